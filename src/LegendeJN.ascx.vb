@@ -1,0 +1,28 @@
+Option Strict Off
+Option Explicit On 
+
+''' <summary>
+''' Two-label legend control; neither label is set in code, so captions stay as written in markup.
+''' </summary>
+Public MustInherit Class LegendeJN
+    Inherits System.Web.UI.UserControl
+
+#Region " Vom Web Form Designer generierter Code "
+
+    'Dieser Aufruf ist für den Web Form Designer erforderlich.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: Der Web Form Designer erfordert diese Methode.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+
+End Class

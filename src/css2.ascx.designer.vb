@@ -1,0 +1,6 @@
+Option Strict Off
+Option Explicit On
+
+Partial Public MustInherit Class css2
+
+End Class

@@ -1,0 +1,46 @@
+Partial Public Class firmaAuswaehlen
+	Inherits clsMeltenorPage
+
+
+	Protected WithEvents btnUebernehmen As System.Web.UI.WebControls.Button
+	Protected WithEvents lbltitelFirmenliste As System.Web.UI.WebControls.Label
+    Protected UcListe As ucFirmenListe
+
+    Public Sub New()
+        MyBase.New()
+        ' Page_Load is attached here by hand; adding Handles MyBase.Load as well would run it
+        ' twice per request.
+        AddHandler MyBase.Load, AddressOf Page_Load
+    End Sub
+
+#Region " Vom Web Form Designer generierter Code "
+
+	'Dieser Aufruf ist für den Web Form-Designer erforderlich.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+	End Sub
+
+	Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+		'CODEGEN: Diese Methode ist für den Web Form-Designer erforderlich.
+		'Der Code kann mit dem Code-Editor geändert werden.
+		InitializeComponent()
+
+	End Sub
+
+#End Region
+
+	Private Sub btnUebernehmen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUebernehmen.Click
+		' With no company picked the click does nothing and the page stays open.
+		If Not sm.FirmenListe.SelectedItem Is Nothing Then
+            'Firma in Anforderung übernehmen
+            With sm.AnforderungenListe.SelectedItem
+                .Firma = sm.FirmenListe.SelectedItem
+                .State = clsBaseDbObject.ObjectState.osNewDupliziert
+                .Rechte = ObjektRecht.orBESITZER
+                .AID = -1
+            End With
+			Response.Redirect("../anforderungen/anforderungSpeichern.aspx")
+		End If
+	End Sub
+
+End Class
