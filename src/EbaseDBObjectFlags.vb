@@ -11,6 +11,10 @@ Public Enum DbObjectFlags As Integer
     flBemerkungPVAnzeigen = 32
     flGroupBemerkungPVAnzeigen = 64
     flAusblenden = 128
+    IsModified = 256
+    IsNewModified = 512
+    objIstAusVergleichGeladen = 1024
+    objISTAusDBGeladen = 2048
     flAll = Integer.MaxValue
 End Enum
 

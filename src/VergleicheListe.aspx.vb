@@ -69,7 +69,7 @@ Public Class vergleicheListe
         End If
 
         'Ist Aktualisisieren noetig?
-        If myName().CompareTo(Hilfsklassen.clsUtilites.extractSeiteName(Request.ServerVariables("HTTP_REFERER"))) <> 0 Then
+        If myName.CompareTo(Hilfsklassen.clsUtilites.extractSeiteName(Request.ServerVariables("HTTP_REFERER"))) <> 0 Then
             'User kommt nicht von sich selbst (Über Reload-Button z.b.) -> Aktualisieren
             If aktuelleSeiteIstAktualisiert = False Then
                 ' Refresh only when the referrer is another page and the temporary-comparison

@@ -1,5 +1,6 @@
 Option Explicit On 
 
+Namespace Hilfsklassen
 Public Class clsAbbruchItem
 
     Private _RelPfad As String
@@ -142,3 +143,4 @@ Public Class clsAbbruchStack
     End Sub
 
 End Class
+End Namespace

@@ -28,14 +28,14 @@ Public Class clsLBaseDBObject
 
 #Region "Methoden"
 
-    Sub add(ByRef P As clsBaseDbObject)
+    Sub add(ByVal P As clsBaseDbObject)
         ' Uses the object's ID as key, so two objects with the same ID, such as two unsaved
         ' ones at -1, cannot both be added this way. Use the overload with an explicit key for
         ' that.
         MyBase.Add(P.ID, P)
     End Sub
 
-    Sub add(ByVal key As Integer, ByRef P As clsBaseDbObject)
+    Sub add(ByVal key As Integer, ByVal P As clsBaseDbObject)
         MyBase.Add(key, P)
     End Sub
 
@@ -62,6 +62,14 @@ Public Class clsLBaseDBObject
             If P.Flag(f) Then anzAusgewaehlt = anzAusgewaehlt + 1
         Next
     End Function
+
+    ''' <summary>
+    ''' Select-all button of the lists: toggles flSelectAll and sets flSelect of every object to it.
+    ''' </summary>
+    Public Sub alleWaehlen()
+        Flag(LBaseDBObjectFlags.flSelectAll) = Not Flag(LBaseDBObjectFlags.flSelectAll)
+        setAlle(Flag(LBaseDBObjectFlags.flSelectAll), DbObjectFlags.flSelect)
+    End Sub
 
     Public Sub setAlle(ByVal Wert As Boolean, ByVal flag As DbObjectFlags)
         Dim P As clsBaseDbObject

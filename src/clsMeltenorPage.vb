@@ -268,8 +268,8 @@ Public Class clsMeltenorPage
                     CType(CurrControl, drpStatus).enabled = False
                 ElseIf TypeOf (CurrControl) Is optFrauHerr Then
                     CType(CurrControl, optFrauHerr).enabled = False
-                ElseIf TypeOf (CurrControl) Is h Then
-                    CType(CurrControl, h).enabled = False
+                ElseIf TypeOf (CurrControl) Is drpBranchen Then
+                    CType(CurrControl, drpBranchen).enabled = False
                 ElseIf TypeOf (CurrControl) Is drpBetriebsgroesse Then
                     CType(CurrControl, drpBetriebsgroesse).enabled = False
 

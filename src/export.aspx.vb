@@ -108,7 +108,7 @@ Public Class export : Inherits clsMeltenorPage
 
         If Not sm.ObjektWaehlen.AnforderungenListe Is Nothing Then
             For Each ObjektTmp In sm.ObjektWaehlen.AnforderungenListe.Liste.Values()
-                If ObjektTmp.dbFlags(DbObjectFlags.flSelect) And _
+                If ObjektTmp.Flag(DbObjectFlags.flSelect) And _
                     ObjektTmp.Rechte = ObjektRecht.orLESEN Then
                     exportOhneBesitzrecht = True
                 End If
@@ -117,7 +117,7 @@ Public Class export : Inherits clsMeltenorPage
 
         If Not sm.ObjektWaehlen.FaehigkeitenListe Is Nothing Then
             For Each ObjektTmp In sm.ObjektWaehlen.FaehigkeitenListe.Liste.Values()
-                If ObjektTmp.dbFlags(DbObjectFlags.flSelect) And _
+                If ObjektTmp.Flag(DbObjectFlags.flSelect) And _
                     ObjektTmp.Rechte = ObjektRecht.orLESEN Then
                     exportOhneBesitzrecht = True
                 End If
@@ -126,7 +126,7 @@ Public Class export : Inherits clsMeltenorPage
 
         If Not sm.ObjektWaehlen.Firmenliste Is Nothing Then
             For Each ObjektTmp In sm.ObjektWaehlen.Firmenliste.Liste.Values()
-                If ObjektTmp.dbFlags(DbObjectFlags.flSelect) And _
+                If ObjektTmp.Flag(DbObjectFlags.flSelect) And _
                     ObjektTmp.Rechte = ObjektRecht.orLESEN Then
                     exportOhneBesitzrecht = True
                 End If
@@ -135,7 +135,7 @@ Public Class export : Inherits clsMeltenorPage
 
         If Not sm.ObjektWaehlen.KlientenListe Is Nothing Then
             For Each ObjektTmp In sm.ObjektWaehlen.KlientenListe.Liste.Values()
-                If ObjektTmp.dbFlags(DbObjectFlags.flSelect) And _
+                If ObjektTmp.Flag(DbObjectFlags.flSelect) And _
                     ObjektTmp.Rechte = ObjektRecht.orLESEN Then
                     exportOhneBesitzrecht = True
                 End If
@@ -144,7 +144,7 @@ Public Class export : Inherits clsMeltenorPage
 
         If Not sm.ObjektWaehlen.VergleicheListe Is Nothing Then
             For Each ObjektTmp In sm.ObjektWaehlen.VergleicheListe.Liste.Values()
-                If ObjektTmp.dbFlags(DbObjectFlags.flSelect) And _
+                If ObjektTmp.Flag(DbObjectFlags.flSelect) And _
                     ObjektTmp.Rechte = ObjektRecht.orLESEN Then
                     exportOhneBesitzrecht = True
                 End If

@@ -58,7 +58,7 @@ Public MustInherit Class ucFaehigkeitenListe
         Me.rm = Me.sm.Resourcemanager
         myName = clsUtilites.getSeiteName(Me)
         DatenQuelle = DS
-        MultiSelect = DatenQuelle.Flags(LBaseDBObjectFlags.flMultiSelection)
+        MultiSelect = DatenQuelle.Flag(LBaseDBObjectFlags.flMultiSelection)
         If IsPostBack And MultiSelect Then
             If Request.Item(Me.ID & "Command:" & Command.cmSelectAll) = "" Then
                 auswahlSetzen()
@@ -117,7 +117,7 @@ Public MustInherit Class ucFaehigkeitenListe
         If BQuelle.Count = 0 Then
             Liste.Visible = False
         Else
-            If BQuelle.Flags(LBaseDBObjectFlags.flSelectAll) = False Then
+            If BQuelle.Flag(LBaseDBObjectFlags.flSelectAll) = False Then
             End If
             Dim AuswahlAllesT As String = Me.rm.getMeldung("MAlle")
             Spalten(0, 0) = "id"
@@ -338,7 +338,7 @@ Public MustInherit Class ucFaehigkeitenListe
     Private Sub auswahlSetzen()
         Dim Prefix As String = Me.ID & "Command:"
         For Each B As clsBaseDbObject In Me.DatenQuelle.GetValueList
-            B.Flags(DbObjectFlags.flSelect) = clsConverter.getBooleanFromCheckBoxZustand(Request.Params.Item(Prefix & Command.cmSelect & ":" & B.ID))
+            B.Flag(DbObjectFlags.flSelect) = clsConverter.getBooleanFromCheckBoxZustand(Request.Params.Item(Prefix & Command.cmSelect & ":" & B.ID))
         Next
     End Sub
 

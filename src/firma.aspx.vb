@@ -107,8 +107,8 @@ Public Class firma
     ''' with t empty or without the view right.
     ''' </summary>
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        validateMe(Me)
-        t = FirmenListe.SelectedItem
+        sm.validateMe(Me)
+        t = sm.FirmenListe.SelectedItem
         If IsNothing(t) Then
             Response.Redirect("../service/objektNichtVerfuegbar.aspx")
         End If
@@ -295,13 +295,13 @@ Public Class firma
                 Select Case t.State
                     Case clsBaseDbObject.ObjectState.osNew, _
                          clsBaseDbObject.ObjectState.osNewModified
-                        Benutzer.DB.add(t)
+                        sm.Benutzer.DB.add(t)
                         lblMeldung.Text = rm.getMeldung("MFirmaWurdeAngelegt", True, Nothing)
                         ' The new record is put into the list and selected by its FIID, so later
                         ' requests and the linked pages load this record instead of the unsaved
                         ' one.
-                        FirmenListe.Liste.add(t)
-                        FirmenListe.SelectedID = t.FIID
+                        sm.FirmenListe.Liste.add(t)
+                        sm.FirmenListe.SelectedID = t.FIID
                         ' Page_Load ran before this click handler while t was still new, so the
                         ' buttons it would show for a saved record are switched on here by the
                         ' same rules.
@@ -316,7 +316,7 @@ Public Class firma
 
 
                     Case Else
-                        Benutzer.DB.save(t)
+                        sm.Benutzer.DB.save(t)
                         lblMeldung.Text = rm.getMeldung("MFirmaWurdeGespeichert", True, Nothing)
                 End Select
 
@@ -363,9 +363,9 @@ Public Class firma
     ''' </summary>
     Private Sub btnNeueAnforderung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNeueAnforderung.Click
         Dim a As clsAnforderung
-        a = New clsAnforderung(FirmenListe.SelectedItem)
-        AnforderungenListe.SelectedItem = a
-        MerkmalListe.Liste = Benutzer.DB.getLMerkmale(AnforderungenListe.SelectedItem)
+        a = New clsAnforderung(sm.FirmenListe.SelectedItem)
+        sm.AnforderungenListe.SelectedItem = a
+        sm.MerkmalListe.Liste = sm.Benutzer.DB.getLMerkmale(sm.AnforderungenListe.SelectedItem)
         Response.Redirect("../anforderungen/anforderungDaten.aspx")
     End Sub
 

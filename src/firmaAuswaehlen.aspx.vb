@@ -29,6 +29,18 @@ Partial Public Class firmaAuswaehlen
 
 #End Region
 
+	''' <summary>
+	''' Shows the companies with one radio button each; the picked one becomes sm.FirmenListe's
+	''' selection, which btnUebernehmen_Click takes over.
+	''' </summary>
+	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+		sm.validateMe(Me)
+		If Not IsPostBack Then sm.FirmenListe.aktualisieren()
+		sm.FirmenListe.Liste.Flag(LBaseDBObjectFlags.flSingleSelection) = True
+		UcListe.go(sm.FirmenListe.Liste)
+		sm.FirmenListe.Liste.Flag(LBaseDBObjectFlags.flSingleSelection) = False
+	End Sub
+
 	Private Sub btnUebernehmen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUebernehmen.Click
 		' With no company picked the click does nothing and the page stays open.
 		If Not sm.FirmenListe.SelectedItem Is Nothing Then

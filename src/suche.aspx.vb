@@ -484,7 +484,7 @@ Partial Public Class suche
             For Each detailID In sm.SucheMan.TemporaereErgebnisse.GetValueList
                 ' Only hits flagged flSelect in the result list are handed over. Their IDs are
                 ' kept as strings.
-                If detailID.flags(DbObjectFlags.flSelect) Then
+                If detailID.Flag(DbObjectFlags.flSelect) Then
                     IDListe.Add(detailID.ID.ToString)
                 End If
             Next
@@ -610,4 +610,6 @@ Partial Public Class suche
 
 #End Region
 
+    Private Sub seiteAnzeigen(ByVal b As Boolean) ' PLACEHOLDER
+    End Sub
 End Class

@@ -174,11 +174,11 @@ Public MustInherit Class ucFirmenListe
             If MultiSelect Then
                 ' The name ID & "Command:4:" & fiid must match the name that auswahlSetzen reads
                 ' back.
-                dUser("Auswahl") = "<input type=""checkbox"" name='" & ID & "Command:" & CInt(Command.cmSelect) & ":" & dUser("fiid").ToString & "' " & clsConverter.getCheckBoxZustandFromBoolean(CInt(dUser("Flags")) And FirmenFlags.flSelect) & ">"
+                dUser("Auswahl") = "<input type=""checkbox"" name='" & ID & "Command:" & CInt(Command.cmSelect) & ":" & dUser("fiid").ToString & "' " & clsConverter.getCheckBoxZustandFromBoolean(CInt(dUser("Flags")) And DbObjectFlags.flSelect) & ">"
             ElseIf SingleSelect Then
                 ' All radios share the name "F", so only one can be posted. auswahlSetzen reads it
                 ' back as Request("f").
-                dUser("Auswahl") = "<input type=""radio"" name=""F"" " & clsConverter.getCheckBoxZustandFromBoolean(CInt(dUser("Flags")) And FirmenFlags.flSelect) & " value=""" & dUser("fiid").ToString & """>"
+                dUser("Auswahl") = "<input type=""radio"" name=""F"" " & clsConverter.getCheckBoxZustandFromBoolean(CInt(dUser("Flags")) And DbObjectFlags.flSelect) & " value=""" & dUser("fiid").ToString & """>"
             End If
         Next
 

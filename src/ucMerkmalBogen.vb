@@ -117,28 +117,28 @@ Partial Public MustInherit Class ucMerkmalBogen
                 DatenQuelle.Bogen = CommandParams(4)
                 MID = CommandParams(5)
                 M = BogenList(DatenQuelle.Bogen, AModus).getByMID(MID)
-                M.flags(DbObjectFlags.flBemerkungAnzeigen) = Not M.flags(DbObjectFlags.flBemerkungAnzeigen)
+                M.Flag(DbObjectFlags.flBemerkungAnzeigen) = Not M.Flag(DbObjectFlags.flBemerkungAnzeigen)
                 DatenQuelle.SelectedID = MID
             Case 3
                 fl = CommandParams(3)
                 DatenQuelle.Bogen = CommandParams(4)
                 MID = CommandParams(5)
                 M = BogenList(DatenQuelle.Bogen, AModus).getByMID(MID)
-                M.flags(DbObjectFlags.flGroupBemerkungAnzeigen) = Not M.flags(DbObjectFlags.flGroupBemerkungAnzeigen)
+                M.Flag(DbObjectFlags.flGroupBemerkungAnzeigen) = Not M.Flag(DbObjectFlags.flGroupBemerkungAnzeigen)
                 DatenQuelle.SelectedID = MID
             Case 2
                 fl = CommandParams(3)
                 DatenQuelle.Bogen = CommandParams(4)
                 MID = CommandParams(5)
                 M = BogenList(DatenQuelle.Bogen, AModus).getByMID(MID)
-                M.flags(DbObjectFlags.flBemerkungPVAnzeigen) = Not M.flags(DbObjectFlags.flBemerkungPVAnzeigen)
+                M.Flag(DbObjectFlags.flBemerkungPVAnzeigen) = Not M.Flag(DbObjectFlags.flBemerkungPVAnzeigen)
                 DatenQuelle.SelectedID = MID
             Case 4
                 fl = CommandParams(3)
                 DatenQuelle.Bogen = CommandParams(4)
                 MID = CommandParams(5)
                 M = BogenList(DatenQuelle.Bogen, AModus).getByMID(MID)
-                M.flags(DbObjectFlags.flGroupBemerkungPVAnzeigen) = Not M.flags(DbObjectFlags.flGroupBemerkungPVAnzeigen)
+                M.Flag(DbObjectFlags.flGroupBemerkungPVAnzeigen) = Not M.Flag(DbObjectFlags.flGroupBemerkungPVAnzeigen)
                 DatenQuelle.SelectedID = MID
             ' Leaves the ID at 0 and the characteristic unset, so the later lookup uses item 0.
             Case 5 'Runterklicken
@@ -178,4 +178,6 @@ Partial Public MustInherit Class ucMerkmalBogen
             Response.Redirect(myName & "?go=" & Now.GetHashCode & "&#M" & MID.ToString)
         End If
     End Sub
+    Public Function go(ByVal L As Merkmale.clsLMerkmale, ByVal aProfilTyp As Profile.clsProfil.ProfilTyp, ByVal AModus As Merkmale.clsBogenGenerator.AnzeigeModus, ByVal CommandsBearbeiten As Boolean) As Merkmale.clsLMerkmale.BogenId ' PLACEHOLDER
+    End Function
 End Class

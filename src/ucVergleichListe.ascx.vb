@@ -61,7 +61,7 @@ Partial Public MustInherit Class ucVergleichListe
         ' The identity check decides the mode, and only the session comparison list can become
         ' temporary; every other source stays non-temporary.
         If DatenQuelle Is sm.VergleichListe.Liste Then
-            temporaer = sm.Flags(SessionFlags.flTempVergleiche)
+            temporaer = sm.Flag(SessionFlags.flTempVergleiche)
         End If
         ' For the temporary search results, every row gets a checkbox whatever its rights.
         If DatenQuelle Is sm.SucheMan.TemporaereErgebnisse Then RechtBeimAuswahlIgnorieren = True
@@ -537,7 +537,7 @@ Partial Public MustInherit Class ucVergleichListe
         ' Every entry's flag is overwritten, including entries that had no checkbox in the posted
         ' form.
         For Each v In DatenQuelle.GetValueList
-            v.Flags(DbObjectFlags.flSelect) = getBooleanFromCheckBoxZustand(Request.Params(prefix & (Command.cmSelect) & ":" & CType(v.VID, String)))
+            v.Flag(DbObjectFlags.flSelect) = getBooleanFromCheckBoxZustand(Request.Params(prefix & (Command.cmSelect) & ":" & CType(v.VID, String)))
         Next
     End Sub
 
@@ -547,7 +547,7 @@ Partial Public MustInherit Class ucVergleichListe
         ' Every entry is scanned for a selection, and the delete page is opened only if at least
         ' one is marked.
         For Each v In DatenQuelle.Values
-            If v.Flags(DbObjectFlags.flSelect) Then rb = True
+            If v.Flag(DbObjectFlags.flSelect) Then rb = True
         Next
         If rb Then
             ' The delete page works on the session list, so the current source is put there first;
@@ -567,7 +567,7 @@ Partial Public MustInherit Class ucVergleichListe
         Dim so As Boolean = False
         Index = 0
         If temporaer Then
-            Dim Merkmale As clsLMerkmale
+            Dim Merkmale As nornetia.Merkmale.clsLMerkmale
             so = False
             ' The "select at least one" message stays only if no entry is saved, because each
             ' successful save overwrites it.
@@ -575,7 +575,7 @@ Partial Public MustInherit Class ucVergleichListe
             Do
                 pv = CType(DatenQuelle.GetByIndex(Index), clsVergleich)
 
-                If pv.Flags(DbObjectFlags.flSelect) Then
+                If pv.Flag(DbObjectFlags.flSelect) Then
                     Merkmale = pv.MerkmalListe
                     Try
                         ' New entries are added and all others are saved.
@@ -587,7 +587,7 @@ Partial Public MustInherit Class ucVergleichListe
                             Case Else
                                 sm.Benutzer.DB.save(pv, Merkmale)
                         End Select
-                        pv.Flags(DbObjectFlags.flSelect) = False
+                        pv.Flag(DbObjectFlags.flSelect) = False
                         ' After an entry is removed, the index is stepped back so that the +1
                         ' below looks at the entry that moved into its place.
                         DatenQuelle.RemoveAt(Index)

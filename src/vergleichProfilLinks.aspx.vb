@@ -759,7 +759,7 @@ Public Class vergleichProfilLinks
             ' The session flag is toggled and the page reloads, so BeispielProfileBeruecksichtigen
             ' adds or removes the example profiles on the next request.
             sm(SessionFlags.flBeispielProfileVorschlagen) = Not sm(SessionFlags.flBeispielProfileVorschlagen)
-            Response.Redirect(myName() & "?go=" & Now().GetHashCode.ToString)
+            Response.Redirect(myName & "?go=" & Now().GetHashCode.ToString)
         End If
     End Sub
     ''' <summary>

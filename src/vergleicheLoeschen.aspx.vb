@@ -94,7 +94,7 @@ Public Class vergleichLoeschen
         Dim thisLbl As Label
 
         For Each ver In sm.VergleichListe.Liste.GetValueList
-            If ver.fl(DbObjectFlags.flSelect) AndAlso ver.RechtLoeschen Then
+            If ver.Flag(DbObjectFlags.flSelect) AndAlso ver.RechtLoeschen Then
 
                 thisRow = New TableRow
 
@@ -148,7 +148,7 @@ Public Class vergleichLoeschen
         Dim b As Boolean = False
         Do
             ver = sm.VergleichListe.Liste.GetByIndex(i)
-            If ver.fl(DbObjectFlags.flSelect) AndAlso ver.RechtLoeschen Then
+            If ver.Flag(DbObjectFlags.flSelect) AndAlso ver.RechtLoeschen Then
                 If sm.Ordnerverwaltung IsNot Nothing Then sm.Ordnerverwaltung.Ordnerverwaltung.deleteObjekt(ver.ID)
                 Try
                     ' Only entries in these two states reach the database. Entries in any other
@@ -157,7 +157,7 @@ Public Class vergleichLoeschen
                         Case clsBaseDbObject.ObjectState.osNotModified, clsBaseDbObject.ObjectState.osModified
                             sm.Benutzer.DB.delete(ver)
                     End Select
-                    ver.fl(DbObjectFlags.flSelect) = False
+                    ver.Flag(DbObjectFlags.flSelect) = False
                     sm.VergleichListe.Liste.RemoveAt(i)
                     ' Removing an entry shifts the later ones down, so i steps back to read the
                     ' same index again. For example, after removing index 2, the former index 3 is

@@ -103,7 +103,7 @@ Partial Public Class clsDBAdapterAccess2002
 	''' </summary>
 	Private ReadOnly Property DBWarteSchlange(ByVal index As Int32) As DBWarteSchlangeItem
 		Get
-			Return DBWarteSchlange.Item(index)
+			Return DBWarteSchlange().Item(index)
 		End Get
 	End Property
 
@@ -148,8 +148,8 @@ Partial Public Class clsDBAdapterAccess2002
 	Protected Overrides Function open() As Boolean
 		Dim erg As Boolean = False
 
-		If Conn.State <> ConnectionState.Open Then
-			Conn.Open()
+		If j.State <> ConnectionState.Open Then
+			j.Open()
 		End If
 		erg = True
 
@@ -2978,7 +2978,7 @@ Partial Public Class clsDBAdapterAccess2002
 
 		Me.createDBWarteItem()
 
-		Me.Conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
+		Me.j.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
 		  "Data Source=" & aAccessPfad & ";" & _
 		  "User ID=Admin;" & _
 							"Mode=Share Deny None;" & _
@@ -2988,7 +2988,7 @@ Partial Public Class clsDBAdapterAccess2002
 	Public Sub New(ByVal aAccessPfad As String)
 		MyBase.New()
 		Me.AccessPfad = aAccessPfad
-		Me.Conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
+		Me.j.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
 			"Data Source=" & aAccessPfad & ";" & _
 			"User ID=Admin;"
 		createDBWarteItem()

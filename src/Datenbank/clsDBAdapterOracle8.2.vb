@@ -475,7 +475,7 @@ Partial Public Class clsDBAdapterOracle8
         Try
 
             For Each O In liste.Values
-                If O.isSet(DbObjectFlags.flSelect) Then 'falls O ausgewählt
+                If O.Flag(DbObjectFlags.flSelect) Then 'falls O ausgewählt
                     i += 1
                     If part <> "" Then
                         part &= ","

@@ -1240,7 +1240,7 @@ Namespace Datenbank
                     Merkmal.BogenLfdnr = CInt(nz(.Item("Lfdnr")))
 
                     ' An empty MelbaLfdNr becomes -1.
-                    Merkmal(True) = CInt(nz(.Item("MelbaLfdNr"), -1))
+                    Merkmal.BogenLfdnr(True) = CInt(nz(.Item("MelbaLfdNr"), -1))
                     Merkmal.Gruppe = nz(.Item("Gruppe"), "").ToString
                     Merkmal.Gruppe(True) = nz(.Item("MelbaGruppe"), "").ToString
                     Merkmal.GruppeHelpId = nz(.Item("GruppeHelpID"), "").ToString

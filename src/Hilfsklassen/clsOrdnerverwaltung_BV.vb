@@ -174,7 +174,7 @@ Public Class clsResourceManager
 
     Public Sub translateMerkmalliste(ByVal merkmalliste As Merkmale.clsLMerkmale)
         Dim obj, detailobj As Merkmale.clsMerkmal
-        Dim cult As Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo
 
         ' The flag prevents a second run, which would append the comparison label to ID 157 twice.
         If merkmalliste.Translated = True Then Return
@@ -232,7 +232,7 @@ Public Class clsResourceManager
     ''' </summary>
     Public Sub translateBrancheDT(ByVal dt As DataTable)
         Dim dr As DataRow
-        Dim cult As Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo
 
         For Each dr In dt.Rows
             If Thread.CurrentThread.CurrentCulture.TwoLetterISOLanguageName = "de" Or System.Configuration.ConfigurationSettings.AppSettings("translateSeiten").Trim.ToLower = "false" Then
@@ -251,11 +251,11 @@ Public Class clsResourceManager
     ''' </summary>
     Public Function getExistingResources(ByRef PhysicalApplicationPath As String) As ArrayList
         Dim myretAL As New ArrayList
-        Dim culture() As Globalization.CultureInfo
+        Dim culture() As System.Globalization.CultureInfo
         Dim objdir As System.IO.DirectoryInfo
         Dim subObjDir As System.IO.DirectoryInfo
         Dim arrResources() As System.IO.FileInfo
-        Dim cult As Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo
         Dim allDirs As New ArrayList
         Dim obj As String
         'ermittle alle verzeichnise unter MELTENOR\BIN
@@ -267,7 +267,7 @@ Public Class clsResourceManager
             End If
         Next
         'alle Kulturen ab sorten
-        culture = Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.NeutralCultures)
+        culture = System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.NeutralCultures)
         For Each cult In culture
             For Each obj In allDirs
                 If cult.TwoLetterISOLanguageName = obj Then myretAL.Add(cult.TwoLetterISOLanguageName)
@@ -276,7 +276,7 @@ Public Class clsResourceManager
         Return myretAL
     End Function
 
-    Public Function getMeldung(ByVal idText As String, Optional ByVal HTMLEncode As Boolean = True, Optional ByRef cult As Globalization.CultureInfo = Nothing) As String
+    Public Function getMeldung(ByVal idText As String, Optional ByVal HTMLEncode As Boolean = True, Optional ByRef cult As System.Globalization.CultureInfo = Nothing) As String
         Dim meldung As String
 
         If cult Is Nothing Then cult = Thread.CurrentThread.CurrentCulture

@@ -190,5 +190,7 @@ Public Class clsSucheMan
         _LaufendeSuche = SucheFirma
     End Sub
 
+    Public Function suchen() As Integer ' PLACEHOLDER
+    End Function
 End Class
 End Namespace

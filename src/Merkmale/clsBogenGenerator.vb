@@ -470,7 +470,7 @@ Public Class clsBogenGenerator
                             T = New Label
                             C.Controls.Add(T)
                             T.Text = Merkmal1.Beschriftung.GetValue(N - 1).ToString
-                        ElseIf Merkmal1(aAModus = AnzeigeModus.amMelba) >= i Then
+                        ElseIf Merkmal1.Max(aAModus = AnzeigeModus.amMelba) >= i Then
                             C.Text = i.ToString
                         End If
                         C.Wrap = False
@@ -705,7 +705,7 @@ Public Class clsBogenGenerator
             ' Shared by all inputs of one row. It is the radio group name, so a row's buttons
             ' exclude each other. With a prefix it also forms the IDs of the row's search boxes,
             ' BM control and remark boxes, so it must differ between rows of one sheet.
-            Dim Treatment As String = "Wert:" & Merkmal.Bogen & ":" & Merkmal(AModus = AnzeigeModus.amMelba)
+            Dim Treatment As String = "Wert:" & Merkmal.Bogen & ":" & Merkmal.BogenLfdnr(AModus = AnzeigeModus.amMelba)
             Dim fehler As Boolean = False
             Dim BMAdd As Integer = 0
             Dim MerkText As String = Merkmal.Merkmalname(AModus = AnzeigeModus.amMelba)
@@ -783,7 +783,7 @@ Public Class clsBogenGenerator
                         C = New TableCell
                         ' Values outside the range from Min(...) to the Merkmal1(...) limit get an
                         ' empty cell that still fills the column.
-                        If Merkmal1(AModus = AnzeigeModus.amMelba) >= i And Merkmal1.Min(AModus = AnzeigeModus.amMelba) <= i Then
+                        If Merkmal1.Max(AModus = AnzeigeModus.amMelba) >= i And Merkmal1.Min(AModus = AnzeigeModus.amMelba) <= i Then
                             Select Case AModus
                                 Case AnzeigeModus.amSuche
                                     Dim Check As CheckBox
@@ -823,7 +823,7 @@ Public Class clsBogenGenerator
                     ' Width of this feature's own scale. The columns come from the table's first
                     ' feature, so columns beyond ±NMerkmal get "noWert". Example: a table from -4
                     ' to 4 with a feature of width 2 greys -4, -3, 3 and 4.
-                    NMerkmal = MerkmalV(AModus = AnzeigeModus.amMelba) - MerkmalV.Min(AModus = AnzeigeModus.amMelba)
+                    NMerkmal = MerkmalV.Max(AModus = AnzeigeModus.amMelba) - MerkmalV.Min(AModus = AnzeigeModus.amMelba)
                     If Max < 5 Then Platzhalter = 1
                     For i = Min To Max
                         C = New TableCell

@@ -68,10 +68,10 @@ Namespace Merkmale
 		Private Sub getBogen(ByVal BG As BogenId, ByVal AModus As clsBogenGenerator.AnzeigeModus, ByVal SrcML As clsLMerkmale, ByVal DstML As clsLMerkmale)
 			Dim key As Integer
 			For Each Merkmal As clsMerkmal In SrcML.GetValueList
-				' The key comes from the trait's default property, indexed by whether the display
-				' mode is amMelba. Only traits whose key is above zero are copied, but recursion
+				' The key is the trait's position on the sheet (BogenLfdnr), in Melba mode its Melba
+				' position. Only traits whose key is above zero are copied, but recursion
 				' into the details happens for every trait.
-				key = Merkmal(AModus = clsBogenGenerator.AnzeigeModus.amMelba)
+				key = Merkmal.BogenLfdnr(AModus = clsBogenGenerator.AnzeigeModus.amMelba)
 				If Merkmal.Bogen = BG And key > 0 Then
 					DstML.add(key, Merkmal)
 				End If
@@ -107,7 +107,7 @@ Namespace Merkmale
 			End Get
 		End Property
 
-		Public Overloads Sub add(ByVal key As Integer, ByRef Merkmal As clsMerkmal)
+		Public Overloads Sub add(ByVal key As Integer, ByVal Merkmal As clsMerkmal)
 			MyBase.add(key, Merkmal)
 		End Sub
 

@@ -47,6 +47,10 @@ Public MustInherit Class clsMerkmal
 
     Private _Bemerkung As String
 
+    ''' <summary>IDs of features that the code treats specially.</summary>
+    Enum MerkmalID
+        miBMWirkung = 157
+    End Enum
     Enum MerkmalTyp
         mtMerkmalNr
         mtMerkmalJN

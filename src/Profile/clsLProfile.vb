@@ -19,6 +19,17 @@ Namespace Profile
             MyBase.Add(key, P)
         End Sub
 
+        ''' <summary>
+        ''' Select-all of one side of a comparison: toggles flSelectAllLinks or flSelectAllRechts and
+        ''' sets F (flSelectLinks or flSelectRechts) of every profile to it.
+        ''' </summary>
+        Public Sub alleWaehlenVergleich(ByVal F As DbObjectFlags)
+            Dim L As LBaseDBObjectFlags = LBaseDBObjectFlags.flSelectAllRechts
+            If F = DbObjectFlags.flSelectLinks Then L = LBaseDBObjectFlags.flSelectAllLinks
+            Flag(L) = Not Flag(L)
+            setAlle(Flag(L), F)
+        End Sub
+
         Default Overloads ReadOnly Property item(ByVal key As Integer) As clsProfil
             Get
                 Return CType(MyBase.Item(key), clsProfil)

@@ -11,6 +11,7 @@ Namespace Profile
       lsOk = 1
       lsChanged = 2
       lsUnavailable = 3
+      lsError = 4
     End Enum
 
     ' Properties
