@@ -1,0 +1,1 @@
+<%@ Application Inherits="nornetia.Global" Language="C#" %>
