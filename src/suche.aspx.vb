@@ -610,6 +610,65 @@ Partial Public Class suche
 
 #End Region
 
-    Private Sub seiteAnzeigen(ByVal b As Boolean) ' PLACEHOLDER
+    ''' <summary>
+    ''' Zeichnet die Seite aus sm.SucheMan: Bereich, Kriterien, bei erweiterter Suche den
+    ''' Merkmalbogen mit den Suchwerten und die temporaeren Ergebnisse. b: die geposteten
+    ''' Eingaben und Befehle des Bogens werden uebernommen (Postback).
+    ''' </summary>
+    Private Sub seiteAnzeigen(ByVal b As Boolean)
+        Dim S As clsSuche = sm.SucheMan.LaufendeSuche
+        Dim PTyp As clsProfil.ProfilTyp
+        Dim MitProfil As Boolean = True
+
+        Select Case S.Typ
+            Case SuchTyp.stFirma
+                lblBereich.Text = rm.getMeldung("MBereichFirmen")
+                MitProfil = False
+            Case SuchTyp.stAnforderung
+                lblBereich.Text = rm.getMeldung("MBereichAnforderungen")
+                PTyp = clsProfil.ProfilTyp.ptAnforderung
+            Case SuchTyp.stBeispielProfile
+                lblBereich.Text = rm.getMeldung("MBereichBeispielprofile")
+                PTyp = clsProfil.ProfilTyp.ptAnforderung
+            Case SuchTyp.stKlient
+                lblBereich.Text = rm.getMeldung("MBereichKlienten")
+                MitProfil = False
+            Case SuchTyp.stFaehigkeit
+                lblBereich.Text = rm.getMeldung("MBereichFaehigkeiten")
+                PTyp = clsProfil.ProfilTyp.ptFaehigkeit
+            Case SuchTyp.stVergleich
+                lblBereich.Text = rm.getMeldung("MBereichVergleiche")
+                PTyp = clsProfil.ProfilTyp.ptVergleich
+        End Select
+
+        'Kriterien
+        pnlKriterien.Controls.Clear()
+        pnlKriterien.Controls.Add(kv.getKriterienView(S))
+        btnRemoveKriterium.Visible = S.Count > 0
+        If S.LeereKriterienAnzeigen Then
+            btnLeereKriterien.Text = rm.getMeldung("MLeereKriterienAusBlenden")
+        Else
+            btnLeereKriterien.Text = rm.getMeldung("MLeereKriterienEinBlenden")
+        End If
+
+        'erweiterte Suche: Suchwerte auf dem Merkmalbogen
+        b_tnErweiterteSuche.Visible = MitProfil
+        If S.ErweiterteSuche Then
+            b_tnErweiterteSuche.Text = rm.getMeldung("MErweiterteSucheAusblenden")
+        Else
+            b_tnErweiterteSuche.Text = rm.getMeldung("MErweiterteSucheEinblenden")
+        End If
+        MerkmalBogen.Visible = MitProfil And S.ErweiterteSuche
+        If MerkmalBogen.Visible Then
+            MerkmalBogen.go(S.SuchProfil.MerkmalListe, PTyp, Merkmale.clsBogenGenerator.AnzeigeModus.amSuche, b)
+        End If
+
+        'temporaere Ergebnisse zur Auswahl
+        pnlZusatz.Visible = sm.SucheMan.TemporaereErgebnisse.Count > 0
+        pnlSuchErgebnisse.Visible = pnlZusatz.Visible
+        If pnlZusatz.Visible Then
+            sm.SucheMan.TemporaereErgebnisse.Flag(LBaseDBObjectFlags.flMultiSelection) = True
+            temporaereErgebnisseAnzeigen()
+        End If
     End Sub
 End Class

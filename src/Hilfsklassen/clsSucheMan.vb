@@ -190,7 +190,26 @@ Public Class clsSucheMan
         _LaufendeSuche = SucheFirma
     End Sub
 
-    Public Function suchen() As Integer ' PLACEHOLDER
+    ''' <summary>
+    ''' Sucht mit den Kriterien der laufenden Suche in der Datenbank, prueft jeden Treffer gegen
+    ''' die Merkmalswerte (erweiterte Suche) und legt die Treffer ausgewaehlt in den temporaeren
+    ''' Ergebnissen ab. Liefert die Anzahl der Treffer.
+    ''' </summary>
+    Public Function suchen() As Integer
+        Dim o As clsBaseDbObject
+        TempErgebnisse = SM.Benutzer.DB.suchen(LaufendeSuche)
+        LaufendeSuche.TempIDs.Clear()
+        For i As Integer = TempErgebnisse.Count - 1 To 0 Step -1
+            o = TempErgebnisse.GetByIndex(i)
+            If LaufendeSuche.ergebnisPruefen(SM.Benutzer.DB, o) Then
+                o.Flag(DbObjectFlags.flSelect) = True
+                LaufendeSuche.TempIDs.Insert(0, o.ID.ToString)
+            Else
+                TempErgebnisse.RemoveAt(i)
+            End If
+        Next
+        LaufendeSuche.IsGesucht = True
+        Return TempErgebnisse.Count
     End Function
 End Class
 End Namespace
