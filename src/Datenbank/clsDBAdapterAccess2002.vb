@@ -108,6 +108,8 @@ Partial Public Class clsDBAdapterAccess2002
 	End Property
 
 	Private Sub warten()
+		' Ohne Application (Benutzer.App) gibt es keine gemeinsame Warteschlange, auf niemanden ist zu warten.
+		If IsNothing(DBWarteSchlange) Then Exit Sub
 		Dim warteTimer As New Timers.Timer()
 		warteTimer.Interval = 2
 		DBWarteItem.Start = Now
@@ -2960,7 +2962,7 @@ Partial Public Class clsDBAdapterAccess2002
 	''' </remarks>
 	Public Overrides Function clone() As clsDbAdapter
 		Dim myType As New clsDBAdapterAccess2002("", "")
-		myType.Conn.ConnectionString = Me.Conn.ConnectionString
+		myType.j.ConnectionString = Me.j.ConnectionString
 		myType.Benutzer = Me.Benutzer
 
 		Return myType
