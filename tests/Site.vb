@@ -22,6 +22,8 @@ Public Class Site
             If _Standard Is Nothing Then
                 _Standard = New Site(True)
                 TestDaten.Einrichten(_Standard.Root)
+                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() _Standard.Dispose()
+                AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() _Standard.Dispose()
             End If
             Return _Standard
         End Get
@@ -105,6 +107,7 @@ Public Class Site
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Directory.Exists(Root) Then Return
         Starten("stop")
         Try
             Directory.Delete(Root, True)
