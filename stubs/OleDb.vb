@@ -281,7 +281,7 @@ Namespace Global.System.Data.OleDb
 
 		''' <summary>
 		''' Übersetzt: "..." und #m/d/yyyy# in SQLite-Literale, DELETE * FROM, DELETE FROM T Alias (ohne AS),
-		''' IIf mit 2 Argumenten, cstr(x) und &amp; (Verkettung, NULL als '').
+		''' IIf mit 2 Argumenten, cstr(x), counter (CREATE TABLE) und &amp; (Verkettung, NULL als '').
 		''' </summary>
 		Friend Shared Function JetNachSqlite(ByVal sql As String) As String
 			If sql Is Nothing Then Return Nothing
@@ -338,6 +338,11 @@ Namespace Global.System.Data.OleDb
 				ElseIf i + 1 < t.Count AndAlso t(i + 1) = "(" AndAlso t(i).ToUpperInvariant() = "CSTR" Then
 					t.Insert(Klammer(t, i + 1, 1), " AS TEXT")
 					t(i) = "CAST"
+				ElseIf t(i).ToUpperInvariant() = "COUNTER" AndAlso t(0).ToUpperInvariant() = "CREATE" Then
+					' Jet-Zähler: SQLite zählt nur im INTEGER PRIMARY KEY, ein Tabellenschlüssel wird dann UNIQUE
+					t(i) = "INTEGER PRIMARY KEY AUTOINCREMENT"
+					Dim p As Integer = t.FindIndex(Function(x) x.ToUpperInvariant() = "PRIMARY")
+					If p > 0 Then t(p) = "UNIQUE" : t(Naechstes(t, p, 1)) = ""
 				End If
 				i += 1
 			End While
