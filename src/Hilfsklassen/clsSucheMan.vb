@@ -192,8 +192,8 @@ Public Class clsSucheMan
 
     ''' <summary>
     ''' Sucht mit den Kriterien der laufenden Suche in der Datenbank, prueft jeden Treffer gegen
-    ''' die Merkmalswerte (erweiterte Suche) und legt die Treffer ausgewaehlt in den temporaeren
-    ''' Ergebnissen ab. Liefert die Anzahl der Treffer.
+    ''' die Merkmalswerte (erweiterte Suche) und legt die Treffer in den temporaeren Ergebnissen
+    ''' ab. Liefert die Anzahl der Treffer.
     ''' </summary>
     Public Function suchen() As Integer
         Dim o As clsBaseDbObject
@@ -202,7 +202,6 @@ Public Class clsSucheMan
         For i As Integer = TempErgebnisse.Count - 1 To 0 Step -1
             o = TempErgebnisse.GetByIndex(i)
             If LaufendeSuche.ergebnisPruefen(SM.Benutzer.DB, o) Then
-                o.Flag(DbObjectFlags.flSelect) = True
                 LaufendeSuche.TempIDs.Insert(0, o.ID.ToString)
             Else
                 TempErgebnisse.RemoveAt(i)

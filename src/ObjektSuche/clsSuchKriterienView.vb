@@ -88,10 +88,10 @@ Public Class clsSuchKriterienView
 
         If AndOrAnzeigen Then
             Dim CBUND As New RadioButton
-            ' The read side looks up the key "i:Kriterium:Operator:i" and casts the part after the
-            ' colon in the posted value. With index 3 the oder button has ID "3:2", which is read
-            ' back as 2. The ID format and the 1/2 suffixes must stay in step with that parsing
-            ' and with the und/oder operator values.
+            ' The buttons post under their group name "Kriterium:Operator:i" with their ID as
+            ' value; the read side casts the part after the colon. With index 3 the oder button
+            ' has ID "3:2", which is read back as 2. The ID format and the 1/2 suffixes must stay
+            ' in step with that parsing and with the und/oder operator values.
             CBUND.ID = CStr(Index) & ":" & 1
             CBUND.GroupName = "Kriterium:Operator:" & Index
             LInner.Controls.Add(CBUND)
@@ -217,7 +217,7 @@ Public Class clsSuchKriterienView
             InsertedSomething = True
             ' The whole "Erstellt am" row is hidden only when both dates are unset. Each half is
             ' then hidden on its own below, and the format hint stays as long as the row is shown.
-            If Not (IsNothing(K)) AndAlso K.ErstelltAmVon.Year < 2 And K.ErstelltAmBis.Year < 2 And Not (LeereKriterienAnzeigen) Then InsertedSomething = False
+            If Not (IsNothing(K)) AndAlso K.ErstelltAmVon.Year < 2 AndAlso K.ErstelltAmBis.Year < 2 And Not (LeereKriterienAnzeigen) Then InsertedSomething = False
             If InsertedSomething Then
 
                 POuter = New Panel
@@ -676,7 +676,7 @@ Public Class clsSuchKriterienView
 
             K = S(i)
 
-            Dim BaseFieldName As String = CStr(i) & ":Kriterium:Operator:" & CStr(i)
+            Dim BaseFieldName As String = "Kriterium:Operator:" & CStr(i)
             If Params(BaseFieldName) <> "" Then
                 ' CInt throws on a value whose second colon-separated part is not numeric. With
                 ' "3:2" the part is "2".
@@ -817,7 +817,7 @@ Public Class clsSuchKriterienView
                 If (tmp.RAnzeige <> "") Then HasSomeCriteria = True
         End Select
 
-        Dim inField = "-1:Kriterium:Operator:-1"
+        Dim inField = "Kriterium:Operator:-1"
         ' Unlike the loop above, the operator of the new criterion is left as constructed when no
         ' button was posted.
         If Params(inField) <> "" Then K.Operator.Operator = CInt(Params(inField).Split(":".ToCharArray)(1))
