@@ -24,7 +24,7 @@
 <p><input type="radio" id="Radio1" name="rgrpNeuesRecht" value="0" runat="server" /><asp:Label id="Lan__Keine" runat="server">kein</asp:Label>
 <input type="radio" id="Radio2" name="rgrpNeuesRecht" value="1" runat="server" /><asp:Label id="Lan__Lesen" runat="server">lesen</asp:Label>
 <input type="radio" id="Radio3" name="rgrpNeuesRecht" value="2" runat="server" /><asp:Label id="Lan__Schreiben" runat="server">schreiben</asp:Label>
-<input type="radio" id="Radio4" name="rgrpNeuesRecht" value="3" runat="server" checked="checked" /><asp:Label id="Lan__Loeschen" runat="server">löschen</asp:Label></p>
+<input type="radio" id="Radio4" name="rgrpNeuesRecht" value="3" runat="server" checked="true" /><asp:Label id="Lan__Loeschen" runat="server">löschen</asp:Label></p>
 <p><asp:Button id="btnJa" runat="server" Text="Ja" /> <asp:Button id="btnNein" runat="server" Text="Nein" /></p>
 </asp:Panel>
 </form>
