@@ -178,6 +178,141 @@ Partial Public MustInherit Class ucMerkmalBogen
             Response.Redirect(myName & "?go=" & Now.GetHashCode & "&#M" & MID.ToString)
         End If
     End Sub
-    Public Function go(ByVal L As Merkmale.clsLMerkmale, ByVal aProfilTyp As Profile.clsProfil.ProfilTyp, ByVal AModus As Merkmale.clsBogenGenerator.AnzeigeModus, ByVal CommandsBearbeiten As Boolean) As Merkmale.clsLMerkmale.BogenId ' PLACEHOLDER
+    ''' <summary>
+    ''' Draws the sheet L.Bogen of L into pnlBogen and returns that sheet. On a postback with
+    ''' CommandsBearbeiten the inputs of the sheet drawn last are first written into L (werteLesen)
+    ''' and a posted sheet button "…Command:<n>:…" is carried out by doCommand, which redirects.
+    ''' Called twice in one request (display mode toggle), it draws the sheet anew.
+    ''' </summary>
+    Public Function go(ByVal L As Merkmale.clsLMerkmale, ByVal aProfilTyp As Profile.clsProfil.ProfilTyp, ByVal AModus As Merkmale.clsBogenGenerator.AnzeigeModus, ByVal CommandsBearbeiten As Boolean) As Merkmale.clsLMerkmale.BogenId
+        myName = Hilfsklassen.clsUtilites.getSeiteName(Me)
+        ' BogenList compares only the sheet, so another list or display mode clears its cache.
+        If Not L Is DatenQuelle Or AModus <> Me.AModus Then _Bgl = Nothing
+        DatenQuelle = L
+        ProfilTyp = aProfilTyp
+        Me.AModus = AModus
+        Suche = (AModus = Merkmale.clsBogenGenerator.AnzeigeModus.amSuche)
+        myPostBack = IsPostBack
+        If CommandsBearbeiten And myPostBack Then
+            werteLesen()
+            ' Under Mono the buttons post as "<UniqueID>$Command:…"; doCommand reads the layout
+            ' "<ID>:Command:<n>:…" (index 2 = command), so the prefix is rebuilt with ":".
+            Dim Prefix As String = UniqueID & IdSeparator
+            For Each key As String In Request.Form.AllKeys
+                If Not IsNothing(key) AndAlso key.StartsWith(Prefix & "Command:") Then
+                    doCommand((ID & ":" & key.Substring(Prefix.Length)).Split(":"c))
+                End If
+            Next
+        End If
+        pnlBogen.Controls.Clear()
+        pnlBogen.Controls.Add(New Merkmale.clsBogenGenerator().getBogen(ProfilTyp, DatenQuelle.Bogen, BogenList(DatenQuelle.Bogen, AModus), DatenQuelle.SelectedID, AModus))
+        legendenZeigen()
+        Return DatenQuelle.Bogen
     End Function
+
+    ''' <summary>
+    ''' Reads the inputs under the names clsBogenGenerator gives them inside this control, per row
+    ''' T = "Wert:<sheet>:<position>": radio group T with the value "<MID>:<value>", text box T,
+    ''' mode list "BM" &amp; T (comparison: box "VergleichBM" &amp; T = "H"), remark boxes
+    ''' "Bemerkung" / "BemerkungPV" &amp; T (only while open), search boxes "Such" &amp; T &amp;
+    ''' ":<value>" and the group default list "DefaultBMSetzen:<group>:<MID>". Values come before
+    ''' modes, because the mode setter keeps only "K" or "" on a feature without a value.
+    ''' </summary>
+    Private Sub werteLesen()
+        Dim P As String = UniqueID & IdSeparator
+        Dim F As Collections.Specialized.NameValueCollection = Request.Form
+        Dim Melba As Boolean = (AModus = Merkmale.clsBogenGenerator.AnzeigeModus.amMelba)
+        Dim Normal As Boolean = (AModus = Merkmale.clsBogenGenerator.AnzeigeModus.amNormal)
+        Dim Liste As Merkmale.clsLMerkmale = BogenList(DatenQuelle.Bogen, AModus)
+        Dim v As String, von, bis As Integer
+        For Each M As Merkmale.clsMerkmal In Liste.GetValueList
+            Dim T As String = "Wert:" & CInt(M.Bogen) & ":" & M.BogenLfdnr(Melba)
+            Dim Text As Boolean = (M.Typ = Merkmale.clsMerkmal.MerkmalTyp.mtMerkmalTxt Or M.Typ = Merkmale.clsMerkmal.MerkmalTyp.mtVMerkmalTxt)
+            v = F(P & T)
+            skala(M, Melba, von, bis)
+            If Text Then
+                If Not IsNothing(v) Then M.Wert = v
+            ElseIf Normal And Not IsNothing(v) Then
+                ' Only the value of one of the row's own radios counts: this MID and a value on
+                ' the feature's scale.
+                Dim w() As String = v.Split(":"c)
+                If w.Length = 2 AndAlso w(0) = M.MID.ToString AndAlso IsNumeric(w(1)) AndAlso CInt(w(1)) >= von AndAlso CInt(w(1)) <= bis Then
+                    M.Wert = CInt(w(1))
+                End If
+            ElseIf Suche And Not IsNothing(M.SuchWerte) Then
+                M.SuchWerte.Clear()
+                For i As Integer = von To bis
+                    If F(P & "Such" & T & ":" & i) <> "" Then M.SuchWerte.Add(i.ToString)
+                Next
+            End If
+            If Normal Then
+                If ProfilTyp = Profile.clsProfil.ProfilTyp.ptVergleich Then
+                    ' The box exists where the table keeps its BM column: not on text rows but 157.
+                    If Not Text Or M.ID = Merkmale.clsMerkmal.MerkmalID.miBMWirkung Then M.BModus = IIf(F(P & "VergleichBM" & T) <> "", "H", "")
+                    v = F(P & "BemerkungPV" & T)
+                    If Not IsNothing(v) Then Hilfsklassen.clsConverter.setEigenschaftValue(M, "BemerkungPV", v)
+                Else
+                    v = F(P & "BM" & T)
+                    If Not IsNothing(v) Then M.BModus = v
+                    v = F(P & "Bemerkung" & T)
+                    If Not IsNothing(v) Then M.Bemerkung = v
+                End If
+            End If
+        Next
+        ' A changed group default goes to every feature of that group on this sheet; the setter
+        ' passes it on to those with a value and no mode yet.
+        If Normal Then
+            For Each M As Merkmale.clsMerkmal In Liste.GetValueList
+                v = F(P & "DefaultBMSetzen:" & M.GruppeID & ":" & M.MID)
+                If Not IsNothing(v) AndAlso v <> M.DefaultBModus Then
+                    For Each M2 As Merkmale.clsMerkmal In Liste.GetValueList
+                        If M2.GruppeID = M.GruppeID Then M2.DefaultBModus = v
+                    Next
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The values the sheet offers for a feature: its Min..Max (Melba 1..3 or 1..5), yes/no 0..1,
+    ''' and for comparisons -(Max-Min)..Max-Min or -1..1. Text features get none (von > bis).
+    ''' </summary>
+    Private Shared Sub skala(ByVal M As Merkmale.clsMerkmal, ByVal Melba As Boolean, ByRef von As Integer, ByRef bis As Integer)
+        von = 0
+        bis = -1
+        Select Case M.Typ
+            Case Merkmale.clsMerkmal.MerkmalTyp.mtMerkmalNr
+                von = CType(M, Merkmale.clsMerkmalNr).Min(Melba)
+                bis = CType(M, Merkmale.clsMerkmalNr).Max(Melba)
+            Case Merkmale.clsMerkmal.MerkmalTyp.mtVMerkmalNr
+                bis = CType(M, Merkmale.clsMerkmalNr).Max - CType(M, Merkmale.clsMerkmalNr).Min
+                von = -bis
+            Case Merkmale.clsMerkmal.MerkmalTyp.mtMerkmalJN
+                bis = 1
+            Case Merkmale.clsMerkmal.MerkmalTyp.mtVMerkmalJN
+                von = -1
+                bis = 1
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Shows the legends that fit what the generator drew for this profile type and mode.
+    ''' </summary>
+    Private Sub legendenZeigen()
+        Dim Normal As Boolean = (AModus = Merkmale.clsBogenGenerator.AnzeigeModus.amNormal)
+        Dim Melba As Boolean = (AModus = Merkmale.clsBogenGenerator.AnzeigeModus.amMelba)
+        Dim V As Boolean = (ProfilTyp = Profile.clsProfil.ProfilTyp.ptVergleich)
+        Dim A As Boolean = (ProfilTyp = Profile.clsProfil.ProfilTyp.ptAnforderung)
+        Dim Fae As Boolean = (ProfilTyp = Profile.clsProfil.ProfilTyp.ptFaehigkeit)
+        ucLegendeZumDBogen.Visible = Normal And DatenQuelle.Bogen = Merkmale.clsLMerkmale.BogenId.biHaupt
+        ucLegendeZumHBogen.Visible = Normal And DatenQuelle.Bogen <> Merkmale.clsLMerkmale.BogenId.biHaupt
+        ucLegendeHMVonDMGeaendert.Visible = Normal And V
+        ucLegendePWerteA.Visible = A And Not Melba
+        ucLegendePWerteF.Visible = Fae And Not Melba
+        ucLegendePWerteMelbaA.Visible = A And Melba
+        ucLegendePWerteMelbaF.Visible = Fae And Melba
+        ucLegendeUebereinstimmung.Visible = V
+        ucLegendeBM.Visible = Normal And Not V
+        ucLegendeHBedarf.Visible = Normal And V
+    End Sub
 End Class

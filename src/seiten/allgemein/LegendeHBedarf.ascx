@@ -1,0 +1,2 @@
+<%@ Control Language="C#" AutoEventWireup="false" Inherits="nornetia.LegendeHBedarf" %>
+<p class="legende">H = Handlungsbedarf beim Merkmal.</p>
