@@ -21,7 +21,7 @@ Public Class Definitionen_anforderungen
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim mySpr As String = "", myFileName, myContent As String, myFileNo As Int32
         mySpr = sm.Benutzer.Sprache
-        myFileName = MapPath("") & "\..\dokumentation\" & myName & ".txt"
+        myFileName = MapPath(".") & "\..\dokumentation\" & myName & ".txt"
         If sm.Benutzer.Sprache <> "de" Then
             mySpr = "." & sm.Benutzer.Sprache
         End If

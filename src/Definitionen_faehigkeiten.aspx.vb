@@ -21,7 +21,7 @@ Public Class Definitionen_faehigkeiten
         Dim mySpr As String = "", myFileName, myContent As String, myFileNo As Int32
         mySpr = sm.Benutzer.Sprache
         ' The path goes one folder up from the page's directory into dokumentation.
-        myFileName = MapPath("") & "\..\dokumentation\" & myName & ".txt"
+        myFileName = MapPath(".") & "\..\dokumentation\" & myName & ".txt"
         If sm.Benutzer.Sprache <> "de" Then
             mySpr = "." & sm.Benutzer.Sprache
         End If

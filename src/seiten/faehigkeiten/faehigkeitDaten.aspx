@@ -2,7 +2,8 @@
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucDruckenFae" Src="../allgemein/ucDruckenFae.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
-<html><head><title>Fähigkeitsprofil</title></head>
+<html><head><title>Fähigkeitsprofil</title>
+	</head>
 <body class="faehigkeit">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtFaehigkeit" />

@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.faehigkeitDrucken" %>
 <%@ Register TagPrefix="uc" TagName="ucMerkmalBogenPrint" Src="../allgemein/ucMerkmalBogenPrint.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucDruckFussZeile" Src="../allgemein/fusszeill.ascx" %>
-<html><head><title>Fähigkeitsprofil drucken</title></head>
+<html><head><title>Fähigkeitsprofil drucken</title>
+	</head>
 <body class="faehigkeit">
 <form id="Form1" method="post" runat="server">
 <p class="knoepfe"><asp:Button id="btnAbbrechen" runat="server" Text="Zurück" /></p>

@@ -3,7 +3,8 @@
 <%@ Register TagPrefix="uc" TagName="ucMerkmalBogen" Src="../allgemein/ucMerkmalBogen.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucDruckenFae" Src="../allgemein/ucDruckenFae.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
-<html><head><title>Fähigkeitsprofil – Merkmale</title></head>
+<html><head><title>Fähigkeitsprofil – Merkmale</title>
+	</head>
 <body class="faehigkeit">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtFaehigkeit" />

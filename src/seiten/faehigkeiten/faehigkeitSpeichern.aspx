@@ -1,6 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.faehigkeitSpeichern" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
-<html><head><title>Fähigkeitsprofil speichern</title></head>
+<html><head><title>Fähigkeitsprofil speichern</title>
+	</head>
 <body class="faehigkeit">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtFaehigkeit" />

@@ -3,7 +3,8 @@
 <%@ Register TagPrefix="uc" TagName="ucFaehigkeitenListe" Src="../allgemein/ucFaehigkeitenListe.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucSuchenFae" Src="../suche/ucSuchenFae.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
-<html><head><title>Fähigkeitsprofile</title></head>
+<html><head><title>Fähigkeitsprofile</title>
+	</head>
 <body class="faehigkeit">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtFaehigkeit" />
