@@ -352,13 +352,14 @@ Public MustInherit Class clsMerkmal
                 Me.State = ObjectState.osModified
                 _BModus = Value
 
-                ' "K" clears the value. The parent is then checked before the details: under a "K"
-                ' parent this one is forced back to "K".
-                If _BModus = clsMerkmal.keineBeurteilung Then Me.Wert = Me.NullWert
+                ' The parent is checked before the details: under a "K" parent this one is forced
+                ' back to "K". "K" then clears the value, after the details, so that the value
+                ' setter finds no rated detail to take it from.
                 If Me.Profil.Typ <> clsProfil.ProfilTyp.ptVergleich Then
                     Me.pruefenVaterWertBeiBM()
                     Me.pruefenKinderWertBeiBM()
                 End If
+                If _BModus = clsMerkmal.keineBeurteilung Then Me.Wert = Me.NullWert
             ElseIf Me.BModus = clsMerkmal.keineBeurteilung And Me.Gesetzt Then
                 Me.BModus = clsMerkmal.unentschiedeneBeurteilung
             End If
