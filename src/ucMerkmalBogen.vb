@@ -228,7 +228,8 @@ Partial Public MustInherit Class ucMerkmalBogen
         For Each M As Merkmale.clsMerkmal In Liste.GetValueList
             Dim T As String = "Wert:" & CInt(M.Bogen) & ":" & M.BogenLfdnr(Melba)
             Dim Text As Boolean = (M.Typ = Merkmale.clsMerkmal.MerkmalTyp.mtMerkmalTxt Or M.Typ = Merkmale.clsMerkmal.MerkmalTyp.mtVMerkmalTxt)
-            v = F(P & T)
+            ' Mono writes the radio group name as set (T), text boxes get the prefix (P & T).
+            v = If(F(P & T), F(T))
             skala(M, Melba, von, bis)
             If Text Then
                 If Not IsNothing(v) Then M.Wert = v
@@ -314,5 +315,7 @@ Partial Public MustInherit Class ucMerkmalBogen
         ucLegendeUebereinstimmung.Visible = V
         ucLegendeBM.Visible = Normal And Not V
         ucLegendeHBedarf.Visible = Normal And V
+        ' The value legends of the profiles already explain N / J.
+        ucLegendeJN.Visible = V
     End Sub
 End Class

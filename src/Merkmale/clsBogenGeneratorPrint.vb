@@ -476,8 +476,8 @@ Public Class clsBogenGeneratorPrint
                             Lab.Text = M.Beschriftung.GetValue(J - 1).ToString
                         Else
                             ' Without captions, a step number is printed only where it does not
-                            ' exceed M(...) for this mode.
-                            If M(AModus = clsBogenGenerator.AnzeigeModus.amMelba) >= I Then Zelle.Text = I.ToString
+                            ' exceed M.Max(...) for this mode.
+                            If M.Max(AModus = clsBogenGenerator.AnzeigeModus.amMelba) >= I Then Zelle.Text = I.ToString
 
                         End If
                         Zelle.Wrap = False
@@ -682,9 +682,9 @@ Public Class clsBogenGeneratorPrint
                         J += 1
                         Zelle = New System.Web.UI.WebControls.TableCell
 
-                        ' Cells from M.Min(...) up to M(...) are framed. The X marks M.Wert for
+                        ' Cells from M.Min(...) up to M.Max(...) are framed. The X marks M.Wert for
                         ' this mode, and every other cell gets a transparent image.
-                        If M(AModus = clsBogenGenerator.AnzeigeModus.amMelba) >= I And M.Min(AModus = clsBogenGenerator.AnzeigeModus.amMelba) <= I Then
+                        If M.Max(AModus = clsBogenGenerator.AnzeigeModus.amMelba) >= I And M.Min(AModus = clsBogenGenerator.AnzeigeModus.amMelba) <= I Then
 
                             Zelle.BorderStyle = BorderStyle.Solid
                             Zelle.BorderWidth = System.Web.UI.WebControls.Unit.Pixel(1)
@@ -717,7 +717,7 @@ Public Class clsBogenGeneratorPrint
                     ' Values are shown mirrored: a stored 2 marks column -2 and a stored -1 marks
                     ' column 1.
                     Dim Wert As Integer = M.Wert * -1
-                    Dim Spanne As Integer = M(AModus = clsBogenGenerator.AnzeigeModus.amMelba) - M.Min(AModus = clsBogenGenerator.AnzeigeModus.amMelba)
+                    Dim Spanne As Integer = M.Max(AModus = clsBogenGenerator.AnzeigeModus.amMelba) - M.Min(AModus = clsBogenGenerator.AnzeigeModus.amMelba)
                     ' Mirrors the filler condition in the constructor, so this row has as many
                     ' cells as the caption row.
                     If Max < 5 Then QuerStreifen = 1

@@ -13,7 +13,7 @@
 <tr><td><asp:Label id="Lan__DStand" runat="server">Stand</asp:Label></td><td><asp:Label id="txtStand" runat="server" /></td></tr>
 <tr><td><asp:Label id="Lan__DAuftraggeber" runat="server">Auftraggeber</asp:Label></td><td><asp:Label id="txtPAuftraggeber" runat="server" /></td></tr>
 <tr><td><asp:Label id="Lan__DKostentraeger" runat="server">Kostenträger</asp:Label></td><td><asp:Label id="txtPKostentraeger" runat="server" /></td></tr>
-<tr><td><asp:Label id="Lan__DICD_Diagnose" runat="server">ICD-Diagnose</asp:Label></td><td><asp:Label id="txtPICD_Diagnose" runat="server" /></td></tr>
+<tr><td><asp:Label id="Lan__DICD_Diagnose" runat="server">ICD-Diagnose</asp:Label></td><td><asp:Label id="txtICD_Diagnose" runat="server" /></td></tr>
 <tr><td><asp:Label id="Lan__DHautpdiagnose" runat="server">Hauptdiagnose</asp:Label></td><td><asp:Label id="txtPHauptdiagnose" runat="server" /></td></tr>
 <tr><td><asp:Label id="Lan__DWeitereDiagnose" runat="server">Weitere Diagnosen</asp:Label></td><td><asp:Label id="txtPDiagnose" runat="server" /></td></tr>
 <tr><td><asp:Label id="Lan__DUntersuchungsgrund" runat="server">Untersuchungsgrund</asp:Label></td><td><asp:Label id="txtPUntersuchungsgrund" runat="server" /></td></tr>
@@ -29,9 +29,9 @@
 <asp:Panel id="pnlHauptBogen" runat="server">
 <asp:Panel id="pnlMelbaLogo1" runat="server"><p>Melba-Anzeige</p></asp:Panel>
 <h2><asp:Label id="Lan__DFaehigkeitsprofil_1" runat="server">Fähigkeitsprofil</asp:Label> – <asp:Label id="Lan__DHauptmerkmale" runat="server">Hauptmerkmale</asp:Label></h2>
-<p><asp:Label id="lblName_1" runat="server" /> <asp:Label id="txtPKlientVollname_1" runat="server" />
+<p><asp:Label id="lblName_1" runat="server" /> <asp:Label id="txtKlientVollname_1" runat="server" />
 <asp:Label id="Lan__DBearbeiter" runat="server">Bearbeiter</asp:Label> <asp:Label id="txtPBearbeiter" runat="server" />
-<asp:Label id="Lan__DDatum" runat="server">Datum</asp:Label> <asp:Label id="txtStand_1" runat="server" /></p>
+</p>
 <uc:ucMerkmalBogenPrint id="ucHauptBogen" runat="server" />
 <uc:ucDruckFussZeile id="ucDruckFussZeile1" runat="server" />
 </asp:Panel>
