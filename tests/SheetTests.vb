@@ -9,6 +9,122 @@ Imports nornetia.Profile
 ''' </summary>
 Public Class SheetTests
 
+#Region "Jobs through the site"
+
+    Private Shared Function Benutzer() As clsBenutzer
+        Return TestDaten.Laden(Site.Standard.Root, TestDaten.Admin)
+    End Function
+
+    ''' <summary>
+    ''' A new client (stored through the adapter) and, through the pages, a new ability profile of
+    ''' it: client chosen in the list, new profile, its data, then its main sheet.
+    ''' </summary>
+    Private Shared Function NeuesProfil(ByVal name As String, ByRef k As clsKlient) As Browser
+        k = New clsKlient(Benutzer())
+        k.Zuname = name
+        k.Vorname = "Test"
+        Benutzer().DB.add(k)
+        Dim b = Site.Standard.Angemeldet()
+        b.Gehe("../faehigkeiten/faehigkeitenListe.aspx?cmd=1:" & k.ID)
+        b.Gehe("../faehigkeiten/faehigkeitenListe.aspx")
+        b.Sende("btnNeueFaehigkeit")
+        b.Sende("btnMerkmale", New Dictionary(Of String, String) From {{"txtPAuftraggeber", name}})
+        Assert.EndsWith("faehigkeitMerkmale.aspx", b.Adresse.AbsolutePath)
+        Return b
+    End Function
+
+    Private Shared Function Profile(ByVal k As clsKlient) As clsLFaehigkeiten
+        Return Benutzer().DB.getLFaehigkeiten(ObjektRecht.orLESEN, k)
+    End Function
+
+    <Fact>
+    Public Sub FaehigkeitsprofilAnlegenSpeichernUndWiederOeffnen()
+        Dim k As clsKlient = Nothing
+        Dim b = NeuesProfil("Anlegen", k)
+        b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"Wert:0:1", "17:4"}})
+        Assert.Contains("nicht beurteilt", b.Html)
+        b.Sende("btnJa", New Dictionary(Of String, String) From {{"cbAuto", "on"}})
+        Assert.Contains("wurde gespeichert", b.Html)
+        Dim f = CType(Profile(k).GetByIndex(0), clsFaehigkeit)
+        Assert.Equal("Anlegen", f.Auftraggeber)
+        Dim l = Benutzer().DB.getLMerkmale(f)
+        Assert.Equal(4, l(17).Wert)
+        Assert.Equal("K", l(22).BModus)
+        b.Sende("btnListeAlleFaehigkeiten")
+        b.Gehe("faehigkeitenListe.aspx?UcListecmd=1:" & f.ID)
+        Assert.Matches("value=""17:4""[^>]*checked", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub BogenHauptUndDetailwerteBemerkungHilfeUndMelba()
+        Dim k As clsKlient = Nothing
+        Dim b = NeuesProfil("Bogen", k)
+        ' 9 is not on the 0..5 scale of feature 22 and is not taken.
+        b.Sende("Command:0:-1:1:17", New Dictionary(Of String, String) From {{"Wert:0:1", "17:4"}, {"Wert:0:2", "22:9"}})
+        Assert.Contains("Detailanalyse (1)", b.Html)
+        b.Sende("Command:0:-1:0:17:1", New Dictionary(Of String, String) From {{"Wert:1:1", "1:2"}})
+        Assert.Contains("Hauptmerkmale", b.Html)
+        Assert.Matches("value=""17:2""[^>]*checked", b.Html)
+        Assert.Contains("detailBewertet.gif", b.Html)
+        Assert.DoesNotMatch("value=""22:[0-9]""[^>]*checked", b.Html)
+        b.Sende("Command:1:-1:0:17")
+        b.Sende("Command:5:../dokumentation/Definitionen-Faehigkeiten.aspx#M17", New Dictionary(Of String, String) From {{"MerkmalBogen$BemerkungWert:0:1", "Notiz"}, {"MerkmalBogen$BMWert:0:3", "K"}})
+        Assert.EndsWith("Definitionen-Faehigkeiten.aspx", b.Adresse.AbsolutePath)
+        Assert.Contains("name=""M17""", b.Html)
+        b.Gehe("../faehigkeiten/faehigkeitMerkmale.aspx")
+        Assert.Contains("value=""Notiz""", b.Html)
+        Assert.Contains("<option selected=""selected"" value=""K"">", b.Html)
+        b.Sende("btn_AnzeigeModus")
+        Assert.DoesNotContain("type=""radio""", b.Html)
+        Assert.Contains(">X</td>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub FaehigkeitsprofilDruckenDuplizierenLoeschen()
+        Dim k As clsKlient = Nothing
+        Dim b = NeuesProfil("Kopie", k)
+        b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"Wert:0:1", "17:3"}})
+        b.Sende("btnJa", New Dictionary(Of String, String) From {{"cbAuto", "on"}})
+        b.Sende("btnZurueckFaehigkeitsmerkmale")
+        b.Sende("btnDruckenFae")
+        Assert.EndsWith("faehigkeitDrucken.aspx", b.Adresse.AbsolutePath)
+        Assert.Contains("Kopie, Test", b.Html)
+        Assert.Contains(">X</td>", b.Html)
+        b.Gehe("faehigkeitDaten.aspx")
+        b.Sende("btnDublizieren")
+        Assert.Contains("wurde dupliziert", b.Html)
+        Assert.Equal(2, Profile(k).Count)
+        For Each f As clsFaehigkeit In Profile(k).GetValueList
+            Assert.Equal(3, Benutzer().DB.getLMerkmale(f)(17).Wert)
+        Next
+        b.Sende("btnZurueckFaehigkeitsmerkmale")
+        b.Sende("btnLoeschen")
+        b.Sende("btnJa")
+        Assert.Contains("wurde gel", b.Html)
+        Assert.Equal(1, Profile(k).Count)
+    End Sub
+
+    <Fact>
+    Public Sub HilfeseitenHabenJedenAnkerUndKontexthilfe()
+        Dim l = Benutzer().DB.getLMerkmale(New clsFaehigkeit(New clsKlient(Benutzer())))
+        Dim b = Site.Standard.Angemeldet()
+        For Each seite In {"Definitionen-Faehigkeiten.aspx", "Definitionen-Anforderungen.aspx"}
+            b.Gehe("../dokumentation/" & seite)
+            For Each m As clsMerkmal In l.getAlleMerkmale.GetValueList
+                Assert.Contains("name=""M" & m.MID & """", b.Html)
+                If m.GruppeHelpId <> "" Then Assert.Contains("name=""" & m.GruppeHelpId & """", b.Html)
+            Next
+        Next
+        b.Gehe("../faehigkeiten/faehigkeitenListe.aspx?alle=1")
+        Assert.DoesNotContain("id=""kontextHilfe""", b.Html)
+        b.Sende("btnKontextHilfe")
+        Assert.Contains("id=""kontextHilfe""", b.Html)
+        b.Sende("btnKontextHilfeAus")
+        Assert.DoesNotContain("id=""kontextHilfe""", b.Html)
+    End Sub
+
+#End Region
+
 #Region "Rules in process"
 
     Private Shared Function Faehigkeit() As clsFaehigkeit
