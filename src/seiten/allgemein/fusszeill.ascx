@@ -1,2 +1,2 @@
 <%@ Control Language="C#" AutoEventWireup="false" Inherits="nornetia.ucDruckFussZeile" %>
-<p class="fussZeile"><asp:Label id="Label1" runat="server">nornetia – Ausdruck</asp:Label></p>
+<p class="fussZeileBearb"><asp:Label id="Label1" runat="server">Erstellt mit nornetia</asp:Label></p>
