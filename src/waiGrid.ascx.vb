@@ -149,8 +149,10 @@ Public MustInherit Class waiGrid
                 ' Columns that are neither bound nor hyperlink columns leave the cell empty.
                 If TypeOf aColumn Is BoundColumn Then
                     bounduntagLink = CType(aColumn, BoundColumn)
-                    ' A format string such as "{0:d}" is applied to the field value. The value is
-                    ' written as it is: callers put inputs and links into bound columns.
+                    ' A format string such as "{0:d}" is applied to the field value. Values are
+                    ' written as they are: the lists' tables hold them HTML-encoded already
+                    ' (clsConverter.getDataTableFromList), and callers put inputs and links into
+                    ' bound columns.
                     If bounduntagLink.DataFormatString <> "" Then
                         strDatenausgabe = String.Format(bounduntagLink.DataFormatString, Aktuell(bounduntagLink.DataField))
                     Else
@@ -165,9 +167,9 @@ Public MustInherit Class waiGrid
                         strLinktext = Link.Text
                     Else
                         If Link.DataTextFormatString <> "" Then
-                            strLinktext = System.Web.HttpUtility.HtmlEncode(String.Format(Link.DataTextFormatString, Aktuell(Link.DataTextField)))
+                            strLinktext = String.Format(Link.DataTextFormatString, Aktuell(Link.DataTextField))
                         Else
-                            strLinktext = System.Web.HttpUtility.HtmlEncode(clsConverter.dataToString(clsConverter.nz(Aktuell(Link.DataTextField), "")))
+                            strLinktext = clsConverter.dataToString(clsConverter.nz(Aktuell(Link.DataTextField), ""))
                         End If
                     End If
 
