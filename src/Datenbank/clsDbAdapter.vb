@@ -1126,10 +1126,10 @@ Namespace Datenbank
                             ' Textwert enthält idealerweise die selektierten Listenpunkte
                             ' Werte getrennt durch , in einer listbox
                             ' Radiobuttons sind immer ein Kreuzerl
-                            If SucheProfilID Then
+                            If SucheProfilID AndAlso nz(.Item("TextWert"), "").ToString <> "" Then
                                 ' TextWert is split on commas and inserted at the start of
                                 ' SuchWerte, e.g. "2,5" gives "2" and "5". An empty TextWert
-                                ' yields one empty entry. SuchWerte is there because
+                                ' (no value chosen) adds none. SuchWerte is there because
                                 ' getLMerkmaleTemplate creates it for search owners.
                                 Merkmal.SuchWerte.InsertRange(0, nz(.Item("TextWert"), "").ToString.Split(",".ToCharArray))
                             End If
