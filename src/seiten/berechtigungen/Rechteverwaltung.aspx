@@ -1,7 +1,9 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.Rechteverwaltung" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="waiGrid" Src="../allgemein/waiGrid.ascx" %>
-<html><head><title>Rechteverwaltung</title></head>
+<%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
+<html><head><title>Rechteverwaltung</title>
+</head>
 <body id="genericbody" runat="server">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtService" />
@@ -9,6 +11,8 @@
 <asp:Panel id="pnlallgAngaben" runat="server">
 <span id="llblAllgAngaben" runat="server">Objekt:</span> <asp:Label id="lblAllgAngaben" runat="server" />
 </asp:Panel>
+<uc:ucKontextHilfe id="ucKontextHilfe" runat="server" />
+<asp:Panel id="kontextHilfe" runat="server" Visible="false"><p>Nur der Besitzer vergibt Rechte: kein, lesen, schreiben oder löschen je Benutzer. "Besitz übergeben" macht einen anderen Benutzer zum Besitzer; Sie wählen dabei, welches Recht Sie selbst behalten.</p></asp:Panel>
 <asp:Label id="lblFehlermeldung" runat="server" CssClass="fehler" />
 <asp:Panel id="pnlRechte" runat="server">
 <p id="Lan__RechteAngeben" runat="server">Geben Sie an, welche Rechte die Benutzer an dem Objekt haben.</p>

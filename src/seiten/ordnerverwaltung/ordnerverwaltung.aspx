@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" EnableViewState="false" Inherits="nornetia.Ordnerverwaltung" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="LegendeOrdner" Src="../allgemein/LegendeOrdner.ascx" %>
-<html><head><title>Persönliche Ordner</title></head>
+<html><head><title>Persönliche Ordner</title>
+</head>
 <body>
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtKein" />

@@ -1,11 +1,15 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.suche" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucMerkmalBogen" Src="../allgemein/ucMerkmalBogen.ascx" %>
-<html><head><title>Suche</title></head>
+<%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
+<html><head><title>Suche</title>
+</head>
 <body id="body" runat="server">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtKein" />
 <h1><asp:Label id="Lan__Suche" runat="server">Suche</asp:Label>: <asp:Label id="lblBereich" runat="server" /></h1>
+<uc:ucKontextHilfe id="UcKontextHilfe1" runat="server" />
+<asp:Panel id="kontextHilfe" runat="server" Visible="false"><p>Geben Sie Kriterien ein; mehrere Kriterien werden mit und/oder verknüpft, "nicht" kehrt ein Kriterium um. Die erweiterte Suche vergleicht auch Merkmalswerte: ein angekreuzter Wert sucht genau diesen Wert, zwei angekreuzte Werte einen Bereich. Wählen Sie unter den Treffern aus und übernehmen Sie die Auswahl in die Liste.</p></asp:Panel>
 <asp:Label id="lblMeldung" runat="server" CssClass="fehler" />
 <a name="eingabe"></a>
 <asp:Panel id="pnlKriterien" runat="server" />
