@@ -1,4 +1,7 @@
 Imports System.Collections.Specialized
+Imports System.Reflection
+Imports System.Web
+Imports System.Web.SessionState
 Imports nornetia.ObjektSuche
 Imports nornetia.Profile
 
@@ -16,6 +19,27 @@ Public Class SucheOrdnerRechteTests
 
     Private Shared Function Laden(Optional ByVal id As String = TestDaten.Admin) As clsBenutzer
         Return TestDaten.Laden(Site.Standard.Root, id)
+    End Function
+
+    ''' <summary>
+    ''' A user of these tests only: its saved search criteria and folder tree stay out of the way
+    ''' of the other tests' admin sessions.
+    ''' </summary>
+    Private Const Eigener As String = "suchtest"
+
+    Private Shared Function EigenerBenutzer() As clsBenutzer
+        SyncLock GetType(SucheOrdnerRechteTests)
+            If Laden(Eigener) Is Nothing Then Laden().DB.addBenutzer(TestDaten.NeuerBenutzer(Eigener, False))
+        End SyncLock
+        Return Laden(Eigener)
+    End Function
+
+    ''' <summary>A session of the user b, as the search classes take it.</summary>
+    Private Shared Function Sitzung(ByVal b As clsBenutzer) As clsSessionMan
+        Dim c As New HttpSessionStateContainer("s", New SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False)
+        Dim ss = CType(Activator.CreateInstance(GetType(HttpSessionState), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Object() {c}, Nothing), HttpSessionState)
+        ss("Benutzer") = b
+        Return New clsSessionMan(ss)
     End Function
 
     Private Shared Function NeuerKlient(ByVal b As clsBenutzer, ByVal zuname As String, Optional ByVal erstellt As Date = Nothing) As clsKlient
@@ -63,11 +87,11 @@ Public Class SucheOrdnerRechteTests
 #Region "Durch die laufende Seite"
     <Fact>
     Public Sub KlientenWerdenNachNamenGesuchtUndDieAuswahlAnDieListeUebergeben()
-        Dim a = Laden()
+        Dim a = EigenerBenutzer()
         Dim t = Kennung()
         Dim alpha = NeuerKlient(a, t & "Alpha"), beta = NeuerKlient(a, t & "Beta")
         NeuerKlient(a, t & "Gamma")
-        Dim b = Site.Standard.Angemeldet()
+        Dim b = Site.Standard.Angemeldet(Eigener)
         b.Gehe("/seiten/klienten/klientenListe.aspx")
         b.Sende("btnSuchenKlientenNeu")
         Assert.EndsWith("/suche/suche.aspx", b.Adresse.AbsolutePath)
@@ -85,7 +109,7 @@ Public Class SucheOrdnerRechteTests
 
     <Fact>
     Public Sub AnforderungsprofileWerdenNachEinemMerkmalswertGefunden()
-        Dim a = Laden()
+        Dim a = EigenerBenutzer()
         Dim t = Kennung()
         Dim f = NeueFirma(a, t)
         Dim m22 As Merkmale.clsMerkmal = Nothing
@@ -97,7 +121,7 @@ Public Class SucheOrdnerRechteTests
             m22 = lm(22)
             a.DB.add(p, lm)
         Next
-        Dim b = Site.Standard.Angemeldet()
+        Dim b = Site.Standard.Angemeldet(Eigener)
         b.Gehe("/seiten/anforderungen/anforderungenListe.aspx?alle=1")
         b.Sende("btnSuchenAnfNeu")
         b.Sende("b_tnErweiterteSuche")
@@ -111,10 +135,10 @@ Public Class SucheOrdnerRechteTests
 
     <Fact>
     Public Sub OrdnerNehmenObjekteAufUndWerdenAmSitzungsendeGespeichert()
-        Dim a = Laden()
+        Dim a = EigenerBenutzer()
         Dim t = Kennung()
         Dim eins = NeueFirma(a, t & "Eins"), zwei = NeueFirma(a, t & "Zwei")
-        Dim b = Site.Standard.Angemeldet()
+        Dim b = Site.Standard.Angemeldet(Eigener)
         b.Gehe("/seiten/ordnerverwaltung/ordnerverwaltung.aspx?menu=true")
         b.Gehe("ordnerverwaltung.aspx?CMDSelectElement=" & Osid(b, "Root"))
         For Each n In {"A", "B"}
@@ -134,11 +158,11 @@ Public Class SucheOrdnerRechteTests
         b.Sende("btnDoMoveElement", Felder("lstMoveTarget", Osid(b, t & "B")))
 
         ' A new sign-in of the same user ends this session; Session_End saves the tree.
-        Site.Standard.Angemeldet()
+        Site.Standard.Angemeldet(Eigener)
         b.Gehe("ordnerverwaltung.aspx")
         Dim zeilen As DataRow() = Nothing
         For i = 1 To 50
-            Dim dt = New clsOrdnerstruktur(Laden().DB.getOrdner(), "").saveElements()
+            Dim dt = New clsOrdnerstruktur(EigenerBenutzer().DB.getOrdner(), "").saveElements()
             zeilen = dt.Select("Bezeichnung='" & t & "C'")
             If zeilen.Length = 1 Then
                 Assert.Equal(t & "B", dt.Select("OSID=" & zeilen(0)("VaterOSID").ToString)(0)("Bezeichnung"))
@@ -149,7 +173,7 @@ Public Class SucheOrdnerRechteTests
         Next
         Assert.Equal(1, zeilen.Length)
 
-        b = Site.Standard.Angemeldet()
+        b = Site.Standard.Angemeldet(Eigener)
         b.Gehe("/seiten/ordnerverwaltung/ordnerverwaltung.aspx?menu=true")
         b.Gehe("ordnerverwaltung.aspx?CMDOpenTree=" & Osid(b, t & "B"))
         b.Gehe("ordnerverwaltung.aspx?CMDOpenTree=" & Osid(b, t & "C"))
@@ -245,6 +269,48 @@ Public Class SucheOrdnerRechteTests
 
         S(0).ErstelltAmBis = #3/14/2001#
         Assert.Empty(Namen(a.DB.suchen(S)))
+    End Sub
+
+    <Fact>
+    Public Sub MerkmalswerteGeltenEinzelnOderAlsBereichAuchNachDemLaden()
+        Dim a = EigenerBenutzer()
+        Dim t = Kennung()
+        Dim k = NeuerKlient(a, t)
+        For Each w In {1, 3, 5}
+            Dim p As New clsFaehigkeit(k)
+            p.Hauptdiagnose = t & w
+            Dim lm = a.DB.getLMerkmale(p)
+            lm(22).Wert = w
+            a.DB.add(p, lm)
+        Next
+        Dim Treffer = Function(S As clsSuche) a.DB.suchen(S).Values.Cast(Of clsFaehigkeit)() _
+            .Where(Function(p) S.ergebnisPruefen(a.DB, p)).Select(Function(p) p.Hauptdiagnose).OrderBy(Function(n) n).ToArray
+
+        Dim S1 As New clsSucheFaehigkeit(Sitzung(a))
+        Eingeben(S1, "Kriterium:Hauptdiagnose:-1", t)
+        S1.ErweiterteSuche = True
+        S1.SuchProfil.MerkmalListe(22).SuchWerte.Add("3")
+        Assert.Equal({t & "3"}, Treffer(S1))
+        S1.SuchProfil.MerkmalListe(22).SuchWerte.Add("5")
+        Assert.Equal({t & "3", t & "5"}, Treffer(S1))
+
+        ' Saved and loaded as the search page does it; the features without values stay free.
+        a.DB.save(S1)
+        Dim S2 As New clsSucheFaehigkeit(Sitzung(a))
+        a.DB.getSuchKriterien(S2)
+        S2.SuchProfil.MerkmalListe = a.DB.getLMerkmale(S2.SuchProfil)
+        Assert.Equal({t & "3", t & "5"}, Treffer(S2))
+    End Sub
+
+    <Fact>
+    Public Sub GespeicherteKriterienDerBeispielprofilSucheWerdenGeladen()
+        Dim a = EigenerBenutzer()
+        Dim S As New clsSucheBeispielProfile(Sitzung(a))
+        Eingeben(S, "Kriterium:Taetigkeit:-1", "Dreher")
+        a.DB.save(S)
+        S = New clsSucheBeispielProfile(Sitzung(a))
+        a.DB.getSuchKriterien(S)
+        Assert.Equal("Dreher", CType(S(0), clsSuchKriteriumAnforderung).Taetigkeit)
     End Sub
 
     <Fact>

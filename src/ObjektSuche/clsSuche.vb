@@ -225,7 +225,7 @@ Public MustInherit Class clsSuche
             Select Case Me.Typ
                 Case SuchTyp.stFirma
                     SK = New clsSuchKriteriumFirma
-                Case SuchTyp.stAnforderung
+                Case SuchTyp.stAnforderung, SuchTyp.stBeispielProfile
                     SK = New clsSuchKriteriumAnforderung
                 Case SuchTyp.stKlient
                     SK = New clsSuchKriteriumKlient
