@@ -1,5 +1,5 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.login" %>
-<html><head><title>Anmeldung</title></head>
+<html><head><title>Anmeldung</title>  </head>
 <body>
 <form id="Form1" method="post" runat="server">
 <h1 id="Lan__HerzlichWillkommen" runat="server">Herzlich willkommen</h1>
