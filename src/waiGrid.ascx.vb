@@ -149,12 +149,13 @@ Public MustInherit Class waiGrid
                 ' Columns that are neither bound nor hyperlink columns leave the cell empty.
                 If TypeOf aColumn Is BoundColumn Then
                     bounduntagLink = CType(aColumn, BoundColumn)
-                    ' A format string such as "{0:d}" is applied to the field value before HTML
-                    ' encoding.
+                    ' A format string such as "{0:d}" is applied to the field value. The value is
+                    ' written as given, as a DataGrid BoundColumn does: callers put markup into
+                    ' bound columns (checkboxes, radios, links) and encode texts themselves.
                     If bounduntagLink.DataFormatString <> "" Then
-                        strDatenausgabe = System.Web.HttpUtility.HtmlEncode(String.Format(bounduntagLink.DataFormatString, Aktuell(bounduntagLink.DataField)))
+                        strDatenausgabe = String.Format(bounduntagLink.DataFormatString, Aktuell(bounduntagLink.DataField))
                     Else
-                        strDatenausgabe = System.Web.HttpUtility.HtmlEncode(clsConverter.dataToString(clsConverter.nz(Aktuell(bounduntagLink.DataField), "")))
+                        strDatenausgabe = clsConverter.dataToString(clsConverter.nz(Aktuell(bounduntagLink.DataField), ""))
                     End If
                     writer.Write(strDatenausgabe)
                 ElseIf TypeOf aColumn Is HyperLinkColumn Or TypeOf aColumn Is WAIHyperLinkColumn Then

@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.listebenutzer" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="waiGrid" Src="../allgemein/waiGrid.ascx" %>
-<html><head><title>Benutzerliste</title>  </head>
+<html><head><title>Benutzerliste</title>
+</head>
 <body>
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtService" />
