@@ -1,5 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.login" %>
 <html><head><title>Anmeldung</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">
