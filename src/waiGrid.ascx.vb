@@ -149,10 +149,9 @@ Public MustInherit Class waiGrid
                 ' Columns that are neither bound nor hyperlink columns leave the cell empty.
                 If TypeOf aColumn Is BoundColumn Then
                     bounduntagLink = CType(aColumn, BoundColumn)
-                    ' A format string such as "{0:d}" is applied to the field value. Values are
-                    ' written as they are: the lists' tables hold them HTML-encoded already
-                    ' (clsConverter.getDataTableFromList), and callers put inputs and links into
-                    ' bound columns.
+                    ' A format string such as "{0:d}" is applied to the field value. The value is
+                    ' written as given, as a DataGrid BoundColumn does: callers put markup into
+                    ' bound columns (checkboxes, radios, links) and encode texts themselves.
                     If bounduntagLink.DataFormatString <> "" Then
                         strDatenausgabe = String.Format(bounduntagLink.DataFormatString, Aktuell(bounduntagLink.DataField))
                     Else
@@ -162,7 +161,9 @@ Public MustInherit Class waiGrid
                 ElseIf TypeOf aColumn Is HyperLinkColumn Or TypeOf aColumn Is WAIHyperLinkColumn Then
 
                     Link = CType(aColumn, HyperLinkColumn)
-                    ' A fixed Text takes priority over DataTextField and is written as given.
+                    ' A fixed Text takes priority over DataTextField and is written as given. Field
+                    ' texts are written as given too: the lists' tables (getDataTableFromList) hold
+                    ' them HTML-encoded already.
                     If Link.Text <> "" Then
                         strLinktext = Link.Text
                     Else

@@ -3,6 +3,7 @@
 <%@ Register TagPrefix="uc" TagName="waiGrid" Src="../allgemein/waiGrid.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Rechteverwaltung</title>
+
 </head>
 <body id="genericbody" runat="server">
 <form id="Form1" method="post" runat="server">

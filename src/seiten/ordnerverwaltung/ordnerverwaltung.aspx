@@ -2,6 +2,7 @@
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="LegendeOrdner" Src="../allgemein/LegendeOrdner.ascx" %>
 <html><head><title>Persönliche Ordner</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

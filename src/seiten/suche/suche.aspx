@@ -3,6 +3,7 @@
 <%@ Register TagPrefix="uc" TagName="ucMerkmalBogen" Src="../allgemein/ucMerkmalBogen.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Suche</title>
+
 </head>
 <body id="body" runat="server">
 <form id="Form1" method="post" runat="server">
