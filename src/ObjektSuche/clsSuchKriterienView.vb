@@ -777,6 +777,8 @@ Public Class clsSuchKriterienView
                 If (tmp.Taetigkeit <> "") Then HasSomeCriteria = True
             Case SuchTyp.stBeispielProfile
                 K = New clsSuchKriteriumAnforderung
+                ' No Firma field is drawn for example profiles; leeren gives it "" for WhereClause.
+                K.leeren()
                 Dim tmp As clsSuchKriteriumAnforderung = K
 
                 Dim BaseFieldName = "Kriterium:Taetigkeit:-1"
