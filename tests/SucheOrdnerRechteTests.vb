@@ -303,14 +303,16 @@ Public Class SucheOrdnerRechteTests
     End Sub
 
     <Fact>
-    Public Sub GespeicherteKriterienDerBeispielprofilSucheWerdenGeladen()
+    Public Sub BeispielprofilKriterienSuchenUndWerdenWiederGeladen()
         Dim a = EigenerBenutzer()
+        Dim t = Kennung()
         Dim S As New clsSucheBeispielProfile(Sitzung(a))
-        Eingeben(S, "Kriterium:Taetigkeit:-1", "Dreher")
+        Eingeben(S, "Kriterium:Taetigkeit:-1", t)
+        Assert.Empty(a.DB.suchen(S).Values)
         a.DB.save(S)
         S = New clsSucheBeispielProfile(Sitzung(a))
         a.DB.getSuchKriterien(S)
-        Assert.Equal("Dreher", CType(S(0), clsSuchKriteriumAnforderung).Taetigkeit)
+        Assert.Equal(t, CType(S(0), clsSuchKriteriumAnforderung).Taetigkeit)
     End Sub
 
     <Fact>
