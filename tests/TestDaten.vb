@@ -35,9 +35,9 @@ Public Module TestDaten
         Dim db = Adapter(root)
         Dim a = NeuerBenutzer(Admin, True)
         db.createAdmin(a)
-        AdapterBenutzer(db, a)
-        db.createBeispielfirma(a)
-        db.addBenutzer(NeuerBenutzer(Zweiter, False))
+        a = Laden(root, Admin)
+        a.DB.createBeispielfirma(a)
+        a.DB.addBenutzer(NeuerBenutzer(Zweiter, False))
     End Sub
 
     ''' <summary>Loads a user of the database by BenutzerID with the adapter set, as login returns it.</summary>

@@ -1,6 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.clsMeltenorPage" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <html><head><title>Objekt nicht verfügbar</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">
