@@ -1,0 +1,2 @@
+<%@ Control Language="C#" AutoEventWireup="false" Inherits="nornetia.drpNotwendigeQualifikationen" %>
+<asp:DropDownList id="l" runat="server"><asp:ListItem Value=""></asp:ListItem><asp:ListItem Value="angelernteTaetigkeit"></asp:ListItem><asp:ListItem Value="Ausbildungsberuf"></asp:ListItem><asp:ListItem Value="TechnikerMeister"></asp:ListItem><asp:ListItem Value="akademischeAusbildung"></asp:ListItem></asp:DropDownList>
