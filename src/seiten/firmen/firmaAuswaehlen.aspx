@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.firmaAuswaehlen" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="firmenListe" Src="../allgemein/ucFirmenListe.ascx" %>
-<html><head><title>Firma auswählen</title></head>
+<html><head><title>Firma auswählen</title>
+</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtAnforderung" />
