@@ -46,10 +46,10 @@ Partial Public Class firmaAuswaehlen
 		If Not sm.FirmenListe.SelectedItem Is Nothing Then
             'Firma in Anforderung übernehmen
             With sm.AnforderungenListe.SelectedItem
+                .AID = -1
                 .Firma = sm.FirmenListe.SelectedItem
                 .State = clsBaseDbObject.ObjectState.osNewDupliziert
                 .Rechte = ObjektRecht.orBESITZER
-                .AID = -1
             End With
 			Response.Redirect("../anforderungen/anforderungSpeichern.aspx")
 		End If

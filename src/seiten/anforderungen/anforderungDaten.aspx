@@ -6,7 +6,7 @@
 <%@ Register TagPrefix="uc" TagName="branche" Src="../allgemein/drpBranchen.ascx" %>
 <%@ Register TagPrefix="uc" TagName="drucken" Src="../allgemein/ucDruckenAnf.ascx" %>
 <html><head><title>Anforderungsprofil</title>
-</head>
+	</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtAnforderung" />

@@ -1,7 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.anforderungDrucken" %>
 <%@ Register TagPrefix="uc" TagName="bogen" Src="../allgemein/ucMerkmalBogenPrint.ascx" %>
 <html><head><title>Anforderungsprofil drucken</title>
-</head>
+	</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <p><asp:Button id="btnAbbrechen" runat="server" Text="Zurück" /></p>

@@ -1,7 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.anforderungLoeschen" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <html><head><title>Anforderungsprofil löschen</title>
-</head>
+	</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtAnforderung" />

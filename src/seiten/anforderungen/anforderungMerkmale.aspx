@@ -6,7 +6,7 @@
 <%@ Register TagPrefix="uc" TagName="drucken" Src="../allgemein/ucDruckenAnf.ascx" %>
 <%@ Register TagPrefix="uc" TagName="kontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Anforderungsprofil: Merkmale</title>
-</head>
+	</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtAnforderung" />
@@ -14,7 +14,7 @@
 <uc:kontextHilfe id="ucKontextHilfe" runat="server" />
 <asp:Panel id="kontextHilfe" runat="server" Visible="false"><p>Wählen Sie je Merkmal einen Wert. Die Nummern-Schaltflächen wechseln zwischen Haupt- und Detailbogen, + und - blenden Bemerkungen ein und aus, die Merkmalnamen öffnen die Definition.</p></asp:Panel>
 <p><uc:suchenAnf id="SuchenAnf" runat="server" /><uc:suchenBeisp id="SuchenBeisp" runat="server" Visible="false" /></p>
-<p><asp:Button id="btnProfilDaten" runat="server" Text="Profildaten" /> <asp:Button id="btnSpeichern" runat="server" Text="Speichern" /> <asp:Button id="btnLoeschen" runat="server" Text="Löschen" /> <asp:Button id="btnRechte" runat="server" Text="Rechte" /> <asp:Button id="btn_AnzeigeModus" runat="server" /> <uc:drucken id="ucDruckenAnf" runat="server" /> <asp:Button id="btnAbbrechen" runat="server" Text="Abbrechen" /></p>
+<p><asp:Button id="btnProfilDaten" runat="server" Text="Profildaten" /> <asp:Button id="btnSpeichern" runat="server" Text="Speichern" /> <asp:Button id="btnLoeschen" runat="server" Text="Löschen" /> <asp:Button id="btnRechte" runat="server" Text="Rechte" Visible="false" /> <asp:Button id="btn_AnzeigeModus" runat="server" /> <uc:drucken id="ucDruckenAnf" runat="server" /> <asp:Button id="btnAbbrechen" runat="server" Text="Abbrechen" /></p>
 <p><asp:Label id="lblMeldung" runat="server" EnableViewState="false" /></p>
 <asp:Panel id="pnlHauptBogen" runat="server">
 <table>

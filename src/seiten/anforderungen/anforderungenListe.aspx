@@ -5,7 +5,7 @@
 <%@ Register TagPrefix="uc" TagName="suchenBeisp" Src="../suche/ucSuchenBeisp.ascx" %>
 <%@ Register TagPrefix="uc" TagName="kontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Anforderungsprofile</title>
-</head>
+	</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtAnforderung" />

@@ -2,7 +2,7 @@
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="firmenListe" Src="../allgemein/ucFirmenListe.ascx" %>
 <html><head><title>Firma auswählen</title>
-</head>
+	</head>
 <body class="anforderung">
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtAnforderung" />
