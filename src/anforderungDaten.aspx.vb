@@ -68,7 +68,14 @@ Public Class anforderungDaten
         btnSpeichern_2.Visible = btnSpeichern.Visible
         btnLoeschen_2.Visible = btnLoeschen.Visible
 
-        If Not IsPostBack Then transferAnforderungToSeite()
+        If Not IsPostBack Then
+            ' Callers such as the folder page select the profile without its features; save and
+            ' the sheet need the features of this profile.
+            If sm.MerkmalListe.Liste.Count = 0 OrElse sm.MerkmalListe.Liste.GetByIndex(0).Profil.ID <> anf.ID Then
+                sm.MerkmalListe.Liste = sm.Benutzer.DB.getLMerkmale(anf)
+            End If
+            transferAnforderungToSeite()
+        End If
         btnAbbrechen.Visible = sm.abbruchStack.kannAbbrechen(Me)
         btnAbbrechen_2.Visible = btnAbbrechen.Visible
     End Sub
