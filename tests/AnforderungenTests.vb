@@ -134,7 +134,7 @@ Public Class AnforderungenTests
         Dim b = ListeDerFirma(f)
         b.Gehe("anforderungenListe.aspx?UcListecmd=2:" & a.AID)
         b.Sende("btnDuplizieren", Felder("txtPTaetigkeit", "Monteur Kopie"))
-        Assert.EndsWith("firmaAuswaehlen.aspx", b.Adresse.AbsolutePath)
+        Assert.Matches("<input type=""radio"" name=""F""[^>]*value=""" & f2.FIID & """>", b.Html)
         b.Sende("btnUebernehmen", Felder("F", f2.FIID.ToString))
         Assert.Contains("wurde dupliziert", b.Html)
         Dim k = Profile(f2).GetByIndex(0)
