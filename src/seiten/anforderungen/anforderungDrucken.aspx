@@ -6,8 +6,8 @@
 <form id="Form1" method="post" runat="server">
 <p><asp:Button id="btnAbbrechen" runat="server" Text="Zurück" /></p>
 <asp:Panel id="pnlMelbaLogo" runat="server">MELBA</asp:Panel>
-<h1><asp:Label id="Lan__DAnforderungsprofil" runat="server" Text="Anforderungsprofil" /> - <asp:Label id="Lan__DDeckblatt" runat="server" Text="Deckblatt" /></h1>
 <asp:Panel id="pnlMeltenorDaten" runat="server">
+<h1><asp:Label id="Lan__DAnforderungsprofil" runat="server" Text="Anforderungsprofil" /> - <asp:Label id="Lan__DDeckblatt" runat="server" Text="Deckblatt" /></h1>
 <table>
 <tr><td>Tätigkeit</td><td><asp:Label id="txtPTaetigkeit" runat="server" /></td></tr>
 <tr><td>Stand</td><td><asp:Label id="txtStand" runat="server" /></td></tr>
@@ -35,7 +35,7 @@
 </table>
 </asp:Panel>
 <asp:Panel id="pnlHauptBogen" runat="server">
-<h2><asp:Label id="Lan__DHauptmerkmale" runat="server" Text="Hauptmerkmale" /> - <asp:Label id="txtTaetigkeit_2" runat="server" /></h2>
+<h2><asp:Label id="Lan__DHauptmerkmale" runat="server" Text="Hauptmerkmale: " /><asp:Label id="txtTaetigkeit_2" runat="server" /></h2>
 <uc:bogen id="ucHauptBogen" runat="server" />
 </asp:Panel>
 <asp:Panel id="pnlMeltenorBogens" runat="server">
