@@ -8,8 +8,10 @@ Public MustInherit Class drpBranchen
     Protected l As System.Web.UI.WebControls.DropDownList
 
     ' The items are there before the page's Load sets Wert and before the posted value is read.
+    ' Without a login there is no database yet; the page's validateMe then sends to the login.
     Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
         Dim sm As New Hilfsklassen.clsSessionMan(Session)
+        If Not sm.Login Then Exit Sub
         Dim r As DataRow
         For Each r In sm.Benutzer.DB.getDTBranchen().Rows
             l.Items.Add(New ListItem(r("Branche").ToString, r("Branche").ToString))
