@@ -15,7 +15,19 @@ Public Class FirmenKlientenTests
         For Each m As Match In Regex.Matches(b.Html, "<select[^>]*name=""([^""]+)""(.*?)</select>", RegexOptions.Singleline)
             If m.Groups(2).Value.Contains("value=""" & wert & """") Then Return m.Groups(1).Value
         Next
-        Return Browser.Attribut(Regex.Match(b.Html, "<input[^>]*type=""radio""[^>]*value=""" & wert & """[^>]*>").Value, "name")
+        For Each m As Match In Regex.Matches(b.Html, "<input[^>]*value=""" & wert & """[^>]*>")
+            If m.Value.Contains("type=""radio""") Then Return Browser.Attribut(m.Value, "name")
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The page as text, with the entities of encoded messages decoded.</summary>
+    Private Shared Function Text(ByVal b As Browser) As String
+        Return Net.WebUtility.HtmlDecode(b.Html)
+    End Function
+
+    Private Shared Function Eingabe(ByVal b As Browser, ByVal name As String) As String
+        Return Regex.Match(b.Html, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value
     End Function
 
     Private Shared Function Admin() As clsBenutzer
@@ -60,7 +72,7 @@ Public Class FirmenKlientenTests
         b.Sende("btnNeueFirma")
         Assert.EndsWith("seiten/firmen/firma.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnSpeichern", FirmaFelder(b, name))
-        Assert.Contains("Firma wurde gespeichert.", b.Html)
+        Assert.Contains("Firma wurde gespeichert.", Text(b))
         Dim f = FirmaInDb(name)
         Assert.Equal("mittlereBetriebe", f.Betriebsgroesse)
         Assert.Equal("Sonstige", f.Branche)
@@ -70,7 +82,7 @@ Public Class FirmenKlientenTests
         ' Another branch than "Sonstige" drops the detail text.
         Dim branche = Regex.Match(b.Html, "<option[^>]*value=""((?!Sonstige"")[^""]+)""").Groups(1).Value
         b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"txtPOrt", "Neustadt"}, {FeldMit(b, "Sonstige"), branche}})
-        Assert.Contains("Firma wurde gespeichert.", b.Html)
+        Assert.Contains("Firma wurde gespeichert.", Text(b))
         f = FirmaInDb(name)
         Assert.Equal("Neustadt", f.Ort)
         Assert.Equal(branche, f.Branche)
@@ -84,12 +96,12 @@ Public Class FirmenKlientenTests
         b.Sende("btnDruckenFirma")
         Assert.EndsWith("seiten/firmen/firmaDrucken.aspx", b.Adresse.AbsolutePath)
         Assert.Contains(name, b.Html)
-        Assert.Contains("mittlere Betriebe", b.Html)
+        Assert.Contains("mittlere Betriebe", Text(b))
         b.Sende("btnAbbrechen")
         Assert.EndsWith("seiten/firmen/firma.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnLoeschen")
         b.Sende("btnJa")
-        Assert.Contains("Firma wurde gelöscht.", b.Html)
+        Assert.Contains("Firma wurde gelöscht.", Text(b))
         Assert.Null(FirmaInDb(name))
     End Sub
 
@@ -101,14 +113,14 @@ Public Class FirmenKlientenTests
         b.Sende("btnNeuerKlient")
         Assert.EndsWith("seiten/klienten/klient.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnSpeichern", KlientFelder(b, zuname))
-        Assert.Contains("Klient wurde gespeichert.", b.Html)
+        Assert.Contains("Klient wurde gespeichert.", Text(b))
         Dim k = KlientInDb(zuname)
         Assert.Equal("Herr", k.Anrede)
         Assert.Equal(3, k.Status)
         Assert.Equal(#11/9/1970#, k.Geburtsdatum)
 
         b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{FeldMit(b, "Frau"), "Frau"}, {FeldMit(b, "3"), "5"}, {"txtPOrt", "Neustadt"}})
-        Assert.Contains("Klient wurde gespeichert.", b.Html)
+        Assert.Contains("Klient wurde gespeichert.", Text(b))
         k = KlientInDb(zuname)
         Assert.Equal("Frau", k.Anrede)
         Assert.Equal(5, k.Status)
@@ -121,11 +133,11 @@ Public Class FirmenKlientenTests
         b.Sende("btnDruckenKlient")
         Assert.EndsWith("seiten/klienten/klientDrucken.aspx", b.Adresse.AbsolutePath)
         Assert.Contains(zuname, b.Html)
-        Assert.Contains("unbefristet beschäftigt", b.Html)
+        Assert.Contains("unbefristet beschäftigt", Text(b))
         b.Sende("btnAbbrechen")
         b.Sende("btnLoeschen")
         b.Sende("btnJa")
-        Assert.Contains("Klient wurde gelöscht.", b.Html)
+        Assert.Contains("Klient wurde gelöscht.", Text(b))
         Assert.Null(KlientInDb(zuname))
     End Sub
 
@@ -138,12 +150,12 @@ Public Class FirmenKlientenTests
         Dim felder = FirmaFelder(b, name)
         felder("txtPOrt") = ""
         b.Sende("btnSpeichern", felder)
-        Assert.Contains("Bitte füllen Sie alle erforderlichen Felder aus.", b.Html)
+        Assert.Contains("Bitte füllen Sie alle erforderlichen Felder aus.", Text(b))
         felder("txtPOrt") = "Altstadt"
         felder("txtStandTag") = "30"
         felder("txtStandMonat") = "2"
         b.Sende("btnSpeichern", felder)
-        Assert.Contains("Fehler im Datum", b.Html)
+        Assert.Contains("Fehler im Datum", Text(b))
         Assert.Null(FirmaInDb(name))
     End Sub
 
@@ -156,7 +168,7 @@ Public Class FirmenKlientenTests
         Dim felder = KlientFelder(b, zuname)
         felder("txtPGDB_Behinderung") = "101"
         b.Sende("btnSpeichern", felder)
-        Assert.Contains("Bitte eine Zahl zwischen 0 und 100", b.Html)
+        Assert.Contains("Bitte eine Zahl zwischen 0 und 100", Text(b))
         Assert.Null(KlientInDb(zuname))
     End Sub
 
@@ -183,13 +195,13 @@ Public Class FirmenKlientenTests
         Dim b = Site.Standard.Angemeldet(TestDaten.Zweiter)
         b.Gehe("../firmen/firmenListe.aspx")
         b.Gehe("firmenListe.aspx?UcListecmd=1:" & f.FIID)
-        Assert.Matches("<input[^>]*name=""txtPFirmaAbteilung""[^>]*readonly", b.Html)
+        Assert.Contains("readonly", Eingabe(b, "txtPFirmaAbteilung"))
         Assert.Matches("<select[^>]*disabled", b.Html)
         Assert.DoesNotContain("name=""btnSpeichern""", b.Html)
         b.Gehe("../klienten/klientenListe.aspx")
         b.Gehe("klientenListe.aspx?UcListecmd=1:" & k.KID)
-        Assert.Matches("<input[^>]*name=""txtPZuname""[^>]*readonly", b.Html)
-        Assert.Matches("<input[^>]*type=""radio""[^>]*disabled", b.Html)
+        Assert.Contains("readonly", Eingabe(b, "txtPZuname"))
+        Assert.Contains("disabled", Eingabe(b, "Anrede"))
         Assert.DoesNotContain("name=""btnSpeichern""", b.Html)
     End Sub
 End Class

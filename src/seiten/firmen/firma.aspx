@@ -5,6 +5,7 @@
 <%@ Register TagPrefix="uc" TagName="ucDruckenFirma" Src="../allgemein/ucDruckenFirma.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Firma</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

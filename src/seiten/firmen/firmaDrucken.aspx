@@ -1,5 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.firmaDrucken" %>
 <html><head><title>Firma</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

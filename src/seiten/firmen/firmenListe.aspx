@@ -4,6 +4,7 @@
 <%@ Register TagPrefix="uc" TagName="ucSuchenFirmen" Src="../allgemein/ucSuchenFirmen.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Firmen</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

@@ -5,6 +5,7 @@
 <%@ Register TagPrefix="uc" TagName="ucDruckenKlient" Src="../allgemein/ucDruckenKlient.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Klient</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

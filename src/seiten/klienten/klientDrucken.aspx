@@ -1,5 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.klientDrucken" %>
 <html><head><title>Klient</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

@@ -4,6 +4,7 @@
 <%@ Register TagPrefix="uc" TagName="ucSuchenKlienten" Src="../allgemein/ucSuchenKlienten.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Klienten</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">
