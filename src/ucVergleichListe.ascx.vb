@@ -86,7 +86,7 @@ Partial Public MustInherit Class ucVergleichListe
             ' "1:17" opens the comparison with vid 17.
             Dim cmds() As String = c.Split(":".ToCharArray)
             doCommand(cmds)
-        ElseIf Request.Item(ID & ":" & btnVergleicheLoeschen.ID) = "" And Request.Item(ID & ":" & btnVergleicheSpeichern.ID) = "" Then
+        ElseIf Request.Item(btnVergleicheLoeschen.UniqueID) = "" And Request.Item(btnVergleicheSpeichern.UniqueID) = "" Then
             getDaten()
         End If
     End Sub
@@ -612,6 +612,15 @@ Partial Public MustInherit Class ucVergleichListe
             End If
             getDaten()
         End If
+    End Sub
+    ''' <summary>
+    ''' Shown once every temporary result is saved: leaves the temporary results and shows the stored
+    ''' comparisons of the type, read again from the database.
+    ''' </summary>
+    Private Sub btnAktualisieren_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAktualisieren.Click
+        sm(SessionFlags.flTempVergleiche) = False
+        sm.VergleichListe.aktualisieren()
+        Response.Redirect("../vergleiche/vergleicheListe.aspx")
     End Sub
     Private Sub Formatierungen()
 
