@@ -146,8 +146,8 @@ Public Class vergleichMerkmale
             sm.referer = Request.ServerVariables("HTTP_REFERER")
 
             ' Prüfen ob gleicher Profilbesitzer vorhanden ist.
-            If ver.profilVergleichTyp = pvTyp.pvtF_FFmin _
-                    Or ver.profilVergleichTyp = pvTyp.pvtA_AAmax _
+            ' Only the requirement-to-requirement types compare two requirement profiles here.
+            If ver.profilVergleichTyp = pvTyp.pvtA_AAmax _
                     Or ver.profilVergleichTyp = pvTyp.pvtA_AAmin Then
 
                 ' Both requirement profiles are loaded only when neither side is unavailable.

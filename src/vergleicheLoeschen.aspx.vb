@@ -40,6 +40,7 @@ Public Class vergleichLoeschen
 
     Protected WithEvents btnJa As System.Web.UI.WebControls.Button
     Protected WithEvents btnNein As System.Web.UI.WebControls.Button
+    Protected WithEvents btnListeVergleiche As System.Web.UI.WebControls.Button
     Protected WithEvents pnlLoeschen As System.Web.UI.WebControls.Panel
     Protected WithEvents pnlVergleichNamen As System.Web.UI.WebControls.Panel
     Protected WithEvents lblMeldung As System.Web.UI.WebControls.Label
@@ -220,7 +221,7 @@ Public Class vergleichLoeschen
         End Try
     End Sub
 
-    Private Sub btnListeVergleiche_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnListeVergleiche_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnListeVergleiche.Click
         Response.Redirect("vergleicheListe.aspx")
     End Sub
 End Class

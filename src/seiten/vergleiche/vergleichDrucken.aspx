@@ -27,8 +27,8 @@
 <uc:fussZeile id="ucDruckFussZeile" runat="server" />
 <asp:Panel id="pnlHauptBogen" runat="server">
 <h2><asp:Label id="lblProfilvergleich_2" runat="server" /> – <asp:Label id="Lan__DHauptmerkmale" runat="server">Hauptmerkmale</asp:Label></h2>
-<p><asp:Label id="lblLAnzeige_1" runat="server" /> <asp:Label id="txtPLAnzeige_1" runat="server" /> (<asp:Label id="txtLStand_1" runat="server" />)<br>
-<asp:Label id="lblRAnzeige_1" runat="server" /> <asp:Label id="txtPRAnzeige_1" runat="server" /> (<asp:Label id="txtRStand_1" runat="server" />)</p>
+<p><asp:Label id="lblLAnzeige_1" runat="server" /> <asp:Label id="txtPLAnzeigeOhneStand_1" runat="server" />, <asp:Label id="txtLStand_1" runat="server" /><br>
+<asp:Label id="lblRAnzeige_1" runat="server" /> <asp:Label id="txtPRAnzeigeOhneStand_1" runat="server" />, <asp:Label id="txtRStand_1" runat="server" /></p>
 <uc:bogenPrint id="ucHauptBogen" runat="server" />
 </asp:Panel>
 <asp:Panel id="pnlBogen1" runat="server">
