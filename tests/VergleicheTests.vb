@@ -181,7 +181,11 @@ Public Class VergleicheTests
         Dim a2 = Anforderung(u, f, #6/1/2024#, 17, 4)
         Dim b = Site.Standard.Angemeldet()
         b.Gehe("../vergleiche/vergleichAuswahl.aspx?v=AAAmax")
+        ' The context help of the left side is the variant of the type.
+        b.Sende("btnKontextHilfe")
+        Assert.Contains("id=""kontextHilfeA_AAmax""", b.Html)
         b.Sende("btnProfileRechts", New Dictionary(Of String, String) From {{"ID", a1.ID.ToString}})
+        Assert.Contains("id=""kontextHilfe""", b.Html)
         b.Sende("btnVergleichDurchfuehren", New Dictionary(Of String, String) From {{"cbID" & a2.ID, a2.ID.ToString}})
         b.Gehe("vergleicheListe.aspx?UcListecmd=1:" & Vid(b.Html, a2.Taetigkeit))
         ' Both profiles of one company: the history print is offered.
