@@ -116,7 +116,7 @@ Public Class AnforderungenTests
         Dim b = ListeDerFirma(f, TestDaten.Zweiter)
         b.Gehe("anforderungenListe.aspx?UcListecmd=2:" & a.AID)
         Assert.Matches("<input[^>]*readonly[^>]*name=""txtPTaetigkeit""", b.Html)
-        Assert.Matches("name=""meltenorDrpArbeitsmarkt\$drpArbeitsmarkt""[^>]*aspNetDisabled", b.Html)
+        Assert.Matches("name=""meltenorDrpArbeitsmarkt\$drpArbeitsmarkt""[^>]*disabled=""disabled""", b.Html)
         Assert.DoesNotContain("name=""btnSpeichern""", b.Html)
         Assert.DoesNotContain("name=""btnLoeschen""", b.Html)
     End Sub
