@@ -167,7 +167,7 @@ Public Class Browser
         End If
         If knopf IsNot Nothing Then
             Dim k = Regex.Match(Html, "<input[^>]*name=""([^""]*\$)?" & Regex.Escape(knopf) & """[^>]*>")
-            Assert.True(k.Success, "Knopf " & knopf & " fehlt auf " & Adresse.ToString)
+            Assert.True(k.Success, "Knopf " & knopf & " fehlt auf " & Adresse.ToString & vbLf & Regex.Replace(Regex.Replace(Html, "(?s)<(style|script).*?</\1>|<[^>]*>", " "), "\s+", " "))
             werte.Add(New KeyValuePair(Of String, String)(Attribut(k.Value, "name"), If(Attribut(k.Value, "value"), "")))
         End If
         Dim form = Regex.Match(Html, "<form[^>]*>", RegexOptions.IgnoreCase)
