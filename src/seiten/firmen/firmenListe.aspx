@@ -1,7 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.firmenListe" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucFirmenListe" Src="../allgemein/ucFirmenListe.ascx" %>
-<%@ Register TagPrefix="uc" TagName="ucSuchenFirmen" Src="../allgemein/ucSuchenFirmen.ascx" %>
+<%@ Register TagPrefix="uc" TagName="ucSuchenFirmen" Src="../suche/ucSuchenFirmen.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Firmen</title>
 

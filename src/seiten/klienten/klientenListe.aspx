@@ -1,7 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.klientenListe" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKlientenListe" Src="../allgemein/ucKlientenListe.ascx" %>
-<%@ Register TagPrefix="uc" TagName="ucSuchenKlienten" Src="../allgemein/ucSuchenKlienten.ascx" %>
+<%@ Register TagPrefix="uc" TagName="ucSuchenKlienten" Src="../suche/ucSuchenKlienten.ascx" %>
 <%@ Register TagPrefix="uc" TagName="ucKontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Klienten</title>
 
