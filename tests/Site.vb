@@ -152,7 +152,8 @@ Public Class Browser
                     If Not gewaehlt.Success Then gewaehlt = Regex.Match(optionen, "<option[^>]*>", RegexOptions.IgnoreCase)
                     If gewaehlt.Success Then werte.Add(New KeyValuePair(Of String, String)(name, If(Attribut(gewaehlt.Value, "value"), "")))
                 Case "textarea"
-                    werte.Add(New KeyValuePair(Of String, String)(name, WebUtility.HtmlDecode(m.Groups(3).Value)))
+                    ' a browser drops the line break right after <textarea>
+                    werte.Add(New KeyValuePair(Of String, String)(name, WebUtility.HtmlDecode(Regex.Replace(m.Groups(3).Value, "^\r?\n", ""))))
                 Case Else
                     If typ = "submit" OrElse typ = "button" OrElse typ = "image" OrElse typ = "file" Then Continue For
                     If (typ = "checkbox" OrElse typ = "radio") AndAlso Not Regex.IsMatch(attr, "\bchecked\b", RegexOptions.IgnoreCase) Then Continue For
