@@ -152,7 +152,8 @@ Public Class Browser
                     If Not gewaehlt.Success Then gewaehlt = Regex.Match(optionen, "<option[^>]*>", RegexOptions.IgnoreCase)
                     If gewaehlt.Success Then werte.Add(New KeyValuePair(Of String, String)(name, If(Attribut(gewaehlt.Value, "value"), "")))
                 Case "textarea"
-                    werte.Add(New KeyValuePair(Of String, String)(name, WebUtility.HtmlDecode(m.Groups(3).Value)))
+                    ' a browser drops the line break right after <textarea>
+                    werte.Add(New KeyValuePair(Of String, String)(name, WebUtility.HtmlDecode(Regex.Replace(m.Groups(3).Value, "^\r?\n", ""))))
                 Case Else
                     If typ = "submit" OrElse typ = "button" OrElse typ = "image" OrElse typ = "file" Then Continue For
                     If (typ = "checkbox" OrElse typ = "radio") AndAlso Not Regex.IsMatch(attr, "\bchecked\b", RegexOptions.IgnoreCase) Then Continue For
@@ -167,7 +168,7 @@ Public Class Browser
         End If
         If knopf IsNot Nothing Then
             Dim k = Regex.Match(Html, "<input[^>]*name=""([^""]*\$)?" & Regex.Escape(knopf) & """[^>]*>")
-            Assert.True(k.Success, "Knopf " & knopf & " fehlt auf " & Adresse.ToString)
+            Assert.True(k.Success, "Knopf " & knopf & " fehlt auf " & Adresse.ToString & vbLf & Regex.Replace(Regex.Replace(Html, "(?s)<(style|script).*?</\1>|<[^>]*>", " "), "\s+", " "))
             werte.Add(New KeyValuePair(Of String, String)(Attribut(k.Value, "name"), If(Attribut(k.Value, "value"), "")))
         End If
         Dim form = Regex.Match(Html, "<form[^>]*>", RegexOptions.IgnoreCase)
