@@ -197,7 +197,7 @@ Public Class SucheOrdnerRechteTests
         Dim zb = Site.Standard.Angemeldet(TestDaten.Zweiter)
         zb.Gehe("/seiten/firmen/firmenListe.aspx?UcListecmd=1:" & f.FIID)
         Assert.EndsWith("/firmen/firma.aspx", zb.Adresse.AbsolutePath)
-        Assert.Matches("<input[^>]*name=""txtPFirmaAbteilung""[^>]*readonly", zb.Html)
+        Assert.Matches("<input(?=[^>]*name=""txtPFirmaAbteilung"")[^>]*readonly", zb.Html)
         Assert.DoesNotContain("name=""btnSpeichern""", zb.Html)
     End Sub
 
