@@ -31,8 +31,8 @@ Partial Public Class import
         ' with no btnImport in the request runs the import here, because the click handler does
         ' not fire then.
         If IsPostBack _
-        AndAlso (Request.Item(UcKontextHilfe1.ID & ":" & "btnKontextHilfe") = "" _
-        And Request.Item(UcKontextHilfe1.ID & ":" & "btnKontextHilfeAus") = "") Then
+        AndAlso (Request.Item(UcKontextHilfe1.UniqueID & IdSeparator & "btnKontextHilfe") = "" _
+        And Request.Item(UcKontextHilfe1.UniqueID & IdSeparator & "btnKontextHilfeAus") = "") Then
             If uploadImportdatei.Value <> "" And Request.Item("btnImport") = "" Then
                 Call u()
 
