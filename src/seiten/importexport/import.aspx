@@ -10,7 +10,7 @@
 <asp:Panel id="kontextHilfe" runat="server" Visible="false"><p>Wählen Sie die Exportdatei, die Sie erhalten haben, und geben Sie das Kennwort ein, das Ihnen der Absender genannt hat.</p></asp:Panel>
 <asp:Label id="lblMeldung" runat="server" CssClass="fehler" /><br />
 <asp:Label id="Lan__ImportTyp" runat="server">Art des Imports</asp:Label><br />
-<input type="radio" id="rbNormal" name="importTyp" runat="server" checked="checked" /><span id="Lan__Normal" runat="server">Exportdatei</span>
+<input type="radio" id="rbNormal" name="importTyp" runat="server" checked="true" /><span id="Lan__Normal" runat="server">Exportdatei</span>
 <input type="radio" id="rbBeispielprofile" name="importTyp" runat="server" /><span id="Lan__Beispielprofile" runat="server">Beispielprofile</span>
 <input type="radio" id="rbBeispielprofileVorschlag" name="importTyp" runat="server" /><span id="Lan__BeispielprofileVorschlaege" runat="server">Vorschläge für Beispielprofile</span><br />
 <asp:Label id="Lan__ImportDatei" runat="server">Importdatei</asp:Label>
