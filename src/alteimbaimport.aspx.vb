@@ -107,7 +107,7 @@ Public Class alteMeltenorImport
         ' The old database is expected at alteDB\meltenor.mdb, two folders above the page's folder.
         Dim imp As altImport.clsAltImport = _
                         New altImport.clsAltImport("targetni", _
-                            Server.MapPath("") _
+                            Server.MapPath(".") _
                             & "\..\..\alteDB\meltenor.mdb", sm)
         Return imp
 
@@ -210,6 +210,7 @@ Public Class alteMeltenorImport
                 refreshSetzen()
                 disableFelder(Me)
                 disableButtons(Me)
+                btnImportAnhalten.Visible = True
                 btnImportAnhalten.Enabled = True
                 td = Now.Subtract(nornetia.altImport.clsAltImport.ImportBeginn)
                 text = objektText & ": " & _

@@ -144,7 +144,7 @@ Public MustInherit Class navigation
     Private Function importMoeglich() As Boolean
         If sm.Benutzer.DB.AlteDatenImportiert Then Return False
 
-        Return Dir(MapPath("") & "\..\..\alteDB\meltenor.mdb") <> ""
+        Return Dir(MapPath(".") & "\..\..\alteDB\meltenor.mdb") <> ""
     End Function
 
 

@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.export" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="kontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
-<html><head><title>Exportieren</title></head>
+<html><head><title>Exportieren</title>
+</head>
 <body>
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtService" />

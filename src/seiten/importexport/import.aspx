@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.import" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="kontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
-<html><head><title>Importieren</title></head>
+<html><head><title>Importieren</title>
+</head>
 <body>
 <form id="Form1" method="post" enctype="multipart/form-data" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtService" />

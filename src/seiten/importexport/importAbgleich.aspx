@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.importAbgleich" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="waiGrid" Src="../allgemein/waiGrid.ascx" %>
-<html><head><title>Import abgleichen</title></head>
+<html><head><title>Import abgleichen</title>
+</head>
 <body>
 <form id="Form1" method="post" runat="server">
 <uc:navigation id="navigation" runat="server" typ="mtService" />
