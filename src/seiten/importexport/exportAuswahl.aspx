@@ -1,6 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.exportAuswahl" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <html><head><title>Exportieren</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

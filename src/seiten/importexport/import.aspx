@@ -2,6 +2,7 @@
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="kontextHilfe" Src="../allgemein/ucKontextHilfe.ascx" %>
 <html><head><title>Importieren</title>
+
 </head>
 <body>
 <form id="Form1" method="post" enctype="multipart/form-data" runat="server">

@@ -2,6 +2,7 @@
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <%@ Register TagPrefix="uc" TagName="waiGrid" Src="../allgemein/waiGrid.ascx" %>
 <html><head><title>Import abgleichen</title>
+
 </head>
 <body>
 <form id="Form1" method="post" runat="server">

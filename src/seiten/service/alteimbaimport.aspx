@@ -1,6 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="nornetia.alteMeltenorImport" %>
 <%@ Register TagPrefix="uc" TagName="navigation" Src="../allgemein/navigation.ascx" %>
 <html><head><title>Alte Daten importieren</title>
+
 </head>
 <body>
 <form id="form1" method="post" runat="server">
