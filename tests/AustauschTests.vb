@@ -87,6 +87,18 @@ Public Class AustauschTests
         Assert.Equal("Importdaten passen nicht zum Benutzer.", Meldung(b))
     End Sub
 
+    <Fact>
+    Public Sub KontexthilfeAufDerImportseiteStartetKeinenImport()
+        Dim b = Site.Standard.Angemeldet(TestDaten.Zweiter)
+        b.Gehe("../importexport/import.aspx?menu=true")
+        b.Sende("btnKontextHilfe")
+        Assert.Contains("id=""kontextHilfe""", b.Html)
+        Assert.Equal("", Meldung(b))
+        b.Sende("btnKontextHilfeAus")
+        Assert.DoesNotContain("id=""kontextHilfe""", b.Html)
+        Assert.Equal("", Meldung(b))
+    End Sub
+
     Private Const AlteDatenbank As String = _
         "CREATE TABLE Benutzer (BenutzerName text, BenZuname text, BenVorname text, Institution text);" & _
         "CREATE TABLE Firmen (FaNr int, Firma text, Branche text, AnzahlMA int, Strasse text, NPlz text, Plz text, Ort text, Telefon text, Bemerkung text, ErstelltVon text, ErstelltAm datetime, VeraendertVon text, VeraendertAm datetime, Lizenzschlüssel text);" & _
