@@ -9,6 +9,31 @@ Imports nornetia.Profile
 ''' </summary>
 Public Class AustauschTests
 
+    ''' <summary>
+    ''' A site of this class's own whose web.config sends error mail to 127.0.0.1 and names the
+    ''' admin for the example-profile exchange (restarted by the start script after the change).
+    ''' </summary>
+    Private Shared ReadOnly Property EigeneSite As Site
+        Get
+            If _EigeneSite Is Nothing Then
+                Dim s As New Site(True)
+                TestDaten.Einrichten(s.Root)
+                Dim cfg = Path.Combine(s.Root, "web.config"), t = File.ReadAllText(cfg)
+                For Each kv In {"Feedback=true", "FeedbackSender=fehler@localhost", "FeedbackEMail=admin@localhost", "SMTPServer=127.0.0.1", _
+                                "BenutzerExportBeispielprofile=admin", "BenutzerImportBeispielprofileVorschlaege=admin"}
+                    Dim k = kv.Split("="c)
+                    t = Regex.Replace(t, "key=""" & k(0) & """ value=""[^""]*""", "key=""" & k(0) & """ value=""" & k(1) & """")
+                Next
+                File.WriteAllText(cfg, t)
+                GetType(Site).GetMethod("Starten", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(s, {""})
+                AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() s.Dispose()
+                _EigeneSite = s
+            End If
+            Return _EigeneSite
+        End Get
+    End Property
+    Private Shared _EigeneSite As Site
+
     ''' <summary>A database file made with the given statements through the Jet stand-in in nornetia.dll.</summary>
     Private Shared Sub DatenbankAnlegen(ByVal pfad As String, ByVal sql As String)
         Directory.CreateDirectory(Path.GetDirectoryName(pfad))
@@ -53,10 +78,17 @@ Public Class AustauschTests
         req.Referer = b.Adresse.ToString
         req.Method = "POST"
         req.ContentType = "multipart/form-data; boundary=" & grenze
+        req.ContentLength = teile.Length
         Using s = req.GetRequestStream()
             teile.WriteTo(s)
         End Using
-        Using resp = CType(req.GetResponse(), HttpWebResponse), r As New StreamReader(resp.GetResponseStream(), Text.Encoding.UTF8)
+        Dim resp As WebResponse
+        Try
+            resp = req.GetResponse()
+        Catch ex As WebException When ex.Response IsNot Nothing
+            resp = ex.Response
+        End Try
+        Using r As New StreamReader(resp.GetResponseStream(), Text.Encoding.UTF8)
             b.Adresse = resp.ResponseUri
             b.Html = r.ReadToEnd()
         End Using
@@ -75,6 +107,114 @@ Public Class AustauschTests
         c.verschluesseln(klar, geheim)
         Return geheim.ToArray
     End Function
+
+    Private Shared Function Felder(ParamArray paare() As String) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i = 0 To paare.Length - 1 Step 2
+            d(paare(i)) = paare(i + 1)
+        Next
+        Return d
+    End Function
+
+    Private Shared Function NeueFirma(ByVal b As clsBenutzer, ByVal name As String) As clsFirma
+        NeueFirma = New clsFirma(b)
+        NeueFirma.FirmaAbteilung = name
+        NeueFirma.Branche = "Handel"
+        NeueFirma.Stand = New Date(2024, 1, 2)
+        b.DB.add(NeueFirma)
+    End Function
+
+    Private Shared Function NeuerKlient(ByVal b As clsBenutzer, ByVal vorname As String, ByVal zuname As String) As clsKlient
+        NeuerKlient = New clsKlient(b)
+        NeuerKlient.Vorname = vorname
+        NeuerKlient.Zuname = zuname
+        NeuerKlient.Geburtsdatum = New Date(1980, 1, 1)
+        b.DB.add(NeuerKlient)
+    End Function
+
+    <Fact>
+    Public Sub ExportAnZweitenUndImportMitDublette()
+        Dim root = Site.Standard.Root
+        Dim a = TestDaten.Laden(root, TestDaten.Admin), z = TestDaten.Laden(root, TestDaten.Zweiter)
+        Dim f = NeueFirma(a, "Tauschfirma"), k = NeuerKlient(a, "Erika", "Tausch"), kz = NeuerKlient(z, "Erika", "Tausch")
+
+        Dim b = Site.Standard.Angemeldet()
+        b.Gehe("../importexport/exportAuswahl.aspx?auswahl=kombination")
+        b.Sende("btnKlienten", Felder("UcListeCommand:4:" & f.FIID, "on"))
+        b.Sende("btnWeiter", Felder("UcListeCommand:4:" & k.KID, "on"))
+        Assert.Contains("2 Objekte f&#252;r Export ausgew&#228;hlt.", b.Html)
+        b.Sende("btnExport", Felder("-1", TestDaten.Zweiter, "txtPWD1", "tausch123", "txtPWD2", "tausch123"))
+        Dim link = Regex.Match(b.Html, "id=""LinkExportdatei"" href=""([^""]+)""").Groups(1).Value
+        Dim datei = New WebClient().DownloadData(New Uri(b.Adresse, link))
+
+        Dim bz = Site.Standard.Angemeldet(TestDaten.Zweiter)
+        bz.Gehe("../importexport/import.aspx?menu=true")
+        Hochladen(bz, datei, "tausch123")
+        Assert.True(bz.Adresse.AbsolutePath.EndsWith("importexport/importAbgleich.aspx"), bz.Html)
+        Assert.Contains("value='db:" & kz.KID & "'", bz.Html)
+        bz.Sende("btnUebernehmen", Felder("G" & k.KID, "db:" & kz.KID))
+        Assert.Contains("Der Import war erfolgreich.", bz.Html)
+        Assert.Equal(1, z.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Tauschfirma").Count)
+        Assert.Equal(1, z.DB.getLKlienten(ObjektRecht.orLESEN).suchen("Erika", "Tausch").Count)
+    End Sub
+
+    <Fact>
+    Public Sub ExportPrueftEmpfaengerKennwortUndZustimmung()
+        Dim root = Site.Standard.Root
+        Dim a = TestDaten.Laden(root, TestDaten.Admin), z = TestDaten.Laden(root, TestDaten.Zweiter)
+        Dim f = NeueFirma(a, "Lesefirma")
+        a.DB.startTransaction()
+        a.DB.addRecht_T(f.FIID, z.BID, ObjektRecht.orLESEN)
+        a.DB.commit()
+
+        Dim b = Site.Standard.Angemeldet(TestDaten.Zweiter)
+        b.Gehe("../importexport/exportAuswahl.aspx?auswahl=firmen")
+        b.Sende("btnWeiter", Felder("UcListeCommand:4:" & f.FIID, "on"))
+        Assert.True(b.Html.Contains("id=""RowSensibleDaten"""), b.Html)
+        b.Sende("btnNeueZeilenEinfuegen", Felder("-1", TestDaten.Admin, "-2", "weg", "-3", "dritter"))
+        Assert.Equal(6, Regex.Matches(b.Html, "type='text' class='cbtn'").Count)
+        b.Sende(Nothing, Felder("D-2", "Löschen"))
+        Assert.Contains("name='-2' value='dritter'", b.Html)
+        Assert.Equal(5, Regex.Matches(b.Html, "type='text' class='cbtn'").Count)
+
+        b.Sende("btnExport", Felder("txtPWD1", "tausch123", "txtPWD2", "tausch124"))
+        Assert.Equal("Kennwortbestätigung fehlgeschlagen", Meldung(b))
+        b.Sende("btnExport", Felder("txtPWD1", "tausch", "txtPWD2", "tausch"))
+        Assert.Equal("Kennwort muss mindestens aus 8 Zeichen bestehen.", Meldung(b))
+        b.Sende("btnExport", Felder("-1", "", "-2", "", "txtPWD1", "tausch123", "txtPWD2", "tausch123"))
+        Assert.Equal("Bitte mindestens eine BenutzerID angeben.", Meldung(b))
+        b.Sende("btnExport", Felder("-1", TestDaten.Admin, "txtPWD1", "tausch123", "txtPWD2", "tausch123"))
+        Assert.Equal("Zustimmung des Besitzers fehlt.", Meldung(b))
+        b.Sende("btnExport", Felder("-1", TestDaten.Admin, "txtPWD1", "tausch123", "txtPWD2", "tausch123", "cbExportSensibleDaten", "on"))
+        Assert.Contains("id=""LinkExportdatei"" href=""../../export/Export-", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub BeispielprofileGehenOhneFormularInDieDatei()
+        Dim a = TestDaten.Laden(EigeneSite.Root, TestDaten.Admin)
+        Dim p As New clsAnforderung(a.DB.getBeispielFirma)
+        p.Taetigkeit = "Beispieltätigkeit"
+        p.MerkmalListe = a.DB.getLMerkmale(p)
+        a.DB.add(p, p.MerkmalListe)
+
+        Dim b = EigeneSite.Angemeldet()
+        b.Gehe("../importexport/exportAuswahl.aspx?menu=true")
+        Assert.Contains("auswahl=beispielprofilevorschlag", b.Html)
+        b.Gehe("exportAuswahl.aspx?auswahl=beispielprofile")
+        b.Sende("btnWeiter", Felder("UcListeCommand:5:" & p.ID, "on"))
+        Assert.DoesNotContain("btnExport", b.Html)
+        Dim link = Regex.Match(b.Html, "id=""LinkExportdatei"" href=""([^""]+)""").Groups(1).Value
+        Assert.NotEmpty(New WebClient().DownloadData(New Uri(b.Adresse, link)))
+        b.Gehe("import.aspx")
+        Assert.Contains("id=""rbBeispielprofile""", b.Html)
+        Assert.Contains("id=""rbBeispielprofileVorschlag""", b.Html)
+
+        Dim z = EigeneSite.Angemeldet(TestDaten.Zweiter)
+        z.Gehe("../importexport/exportAuswahl.aspx")
+        Assert.DoesNotContain("auswahl=beispielprofile", z.Html)
+        z.Gehe("import.aspx")
+        Assert.DoesNotContain("rbBeispielprofile", z.Html)
+    End Sub
 
     <Fact>
     Public Sub ImportWeistFalschesKennwortUndFremdeEmpfaengerAb()
@@ -125,33 +265,31 @@ Public Class AustauschTests
 
     <Fact>
     Public Sub AlteDatenbankWirdSchrittweiseUebernommen()
-        Using s As New Site(True)
-            TestDaten.Einrichten(s.Root)
-            DatenbankAnlegen(Path.Combine(s.Root, "alteDB", "meltenor.mdb"), AlteDatenbank & _
-                ";INSERT INTO AMerkmWerte VALUES (3, '" & New String("3"c, 160) & "', '" & New String("X"c, 160) & "')")
-            Dim b = s.Angemeldet()
-            b.Gehe(Regex.Match(b.Html, "[^""]*alteimbaimport.aspx[^""]*").Value)
-            For Each knopf In {"btnFirmenImportieren", "btnAnforderungenImportieren", "btnKlientenImportieren"}
-                Assert.Matches("name=""" & knopf & """ value=""[^""]*"" id=", b.Html)
-                b.Sende(knopf)
-                SchrittAbwarten(b)
-                Assert.Contains("Import wurde durchgeführt.", Meldung(b))
-            Next
-            Dim zweiter = Regex.Match(b.Html, "<option value=""(\d+)"">[^<]*zweiter").Groups(1).Value
-            b.Sende("btnEinordnen", New Dictionary(Of String, String) From {{"Benutzer:altuser", zweiter}})
+        Dim s = EigeneSite
+        DatenbankAnlegen(Path.Combine(s.Root, "alteDB", "meltenor.mdb"), AlteDatenbank & _
+            ";INSERT INTO AMerkmWerte VALUES (3, '" & New String("3"c, 160) & "', '" & New String("X"c, 160) & "')")
+        Dim b = s.Angemeldet()
+        b.Gehe(Regex.Match(b.Html, "[^""]*alteimbaimport.aspx[^""]*").Value)
+        For Each knopf In {"btnFirmenImportieren", "btnAnforderungenImportieren", "btnKlientenImportieren"}
+            Assert.Matches("name=""" & knopf & """ value=""[^""]*"" id=", b.Html)
+            b.Sende(knopf)
             SchrittAbwarten(b)
-            Assert.StartsWith("Import ist abgeschlossen.", Meldung(b))
+            Assert.Contains("Import wurde durchgeführt.", Meldung(b))
+        Next
+        Dim zweiter = Regex.Match(b.Html, "<option value=""(\d+)"">[^<]*zweiter").Groups(1).Value
+        b.Sende("btnEinordnen", New Dictionary(Of String, String) From {{"Benutzer:altuser", zweiter}})
+        SchrittAbwarten(b)
+        Assert.StartsWith("Import ist abgeschlossen.", Meldung(b))
 
-            Dim z = TestDaten.Laden(s.Root, TestDaten.Zweiter), a = TestDaten.Laden(s.Root, TestDaten.Admin)
-            Assert.Equal(1, z.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Alte Firma").Count)
-            Assert.Equal(0, a.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Alte Firma").Count)
-            Assert.Equal(1, z.DB.getLKlienten(ObjektRecht.orBESITZER).suchen("Kurt", "Alt").Count)
-            Dim lm = z.DB.getLMerkmale(z.DB.getLAnforderungen(ObjektRecht.orBESITZER, Nothing).Values.Cast(Of clsAnforderung).Single())
-            Assert.Equal(2, lm(22).Wert)
-            Assert.Equal(3, lm(40).Wert)
-            b.Gehe("loginWelcome.aspx")
-            Assert.DoesNotContain("alteimbaimport.aspx", b.Html)
-        End Using
+        Dim z = TestDaten.Laden(s.Root, TestDaten.Zweiter), a = TestDaten.Laden(s.Root, TestDaten.Admin)
+        Assert.Equal(1, z.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Alte Firma").Count)
+        Assert.Equal(0, a.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Alte Firma").Count)
+        Assert.Equal(1, z.DB.getLKlienten(ObjektRecht.orBESITZER).suchen("Kurt", "Alt").Count)
+        Dim lm = z.DB.getLMerkmale(z.DB.getLAnforderungen(ObjektRecht.orBESITZER, Nothing).Values.Cast(Of clsAnforderung).Single())
+        Assert.Equal(2, lm(22).Wert)
+        Assert.Equal(3, lm(40).Wert)
+        b.Gehe("loginWelcome.aspx")
+        Assert.DoesNotContain("alteimbaimport.aspx", b.Html)
     End Sub
 
     ''' <summary>A one-message SMTP sink: answers every command with 250 and returns the mail text.</summary>
@@ -184,23 +322,15 @@ Public Class AustauschTests
         Dim l As New TcpListener(IPAddress.Loopback, 25)
         l.Start()
         Try
-            Using s As New Site(True)
-                Dim cfg = Path.Combine(s.Root, "web.config")
-                File.WriteAllText(cfg, File.ReadAllText(cfg).Replace("""Feedback"" value=""false""", """Feedback"" value=""true""") _
-                    .Replace("""FeedbackSender"" value=""""", """FeedbackSender"" value=""fehler@localhost""") _
-                    .Replace("""FeedbackEMail"" value=""""", """FeedbackEMail"" value=""admin@localhost""") _
-                    .Replace("""SMTPServer"" value=""""", """SMTPServer"" value=""127.0.0.1"""))
-                GetType(Site).GetMethod("Starten", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(s, {""})
-                Dim post = Task.Run(Function() MailEmpfangen(l))
-                Dim b = s.Browser()
-                b.Gehe("seiten/service/login.aspx")
-                b.Sende(Nothing, New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnAnmelden"}, {"__EVENTARGUMENT", "verfälscht"}})
-                Assert.Equal(500, b.Status)
-                Assert.True(post.Wait(60000))
-                Assert.Contains("Subject: Meltenor Error", post.Result)
-                Assert.Contains("Path: /seiten/service/login.aspx", post.Result)
-                Assert.Contains("Exception.Type: System.ArgumentException", post.Result)
-            End Using
+            Dim post = Task.Run(Function() MailEmpfangen(l))
+            Dim b = EigeneSite.Browser()
+            b.Gehe("seiten/service/login.aspx")
+            b.Sende(Nothing, New Dictionary(Of String, String) From {{"__EVENTTARGET", "btnAnmelden"}, {"__EVENTARGUMENT", "verfälscht"}})
+            Assert.Equal(500, b.Status)
+            Assert.True(post.Wait(60000))
+            Assert.Contains("Subject: Meltenor Error", post.Result)
+            Assert.Contains("Path: /seiten/service/login.aspx", post.Result)
+            Assert.Contains("Exception.Type: System.ArgumentException", post.Result)
         Finally
             l.Stop()
         End Try
