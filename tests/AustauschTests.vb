@@ -136,7 +136,8 @@ Public Class AustauschTests
     Public Sub ExportAnZweitenUndImportMitDublette()
         Dim root = Site.Standard.Root
         Dim a = TestDaten.Laden(root, TestDaten.Admin), z = TestDaten.Laden(root, TestDaten.Zweiter)
-        Dim f = NeueFirma(a, "Tauschfirma"), k = NeuerKlient(a, "Erika", "Tausch"), kz = NeuerKlient(z, "Erika", "Tausch")
+        Dim f = NeueFirma(a, "Tauschfirma"), k = NeuerKlient(a, "Erika", "Tausch")
+        Dim fz = NeueFirma(z, "Tauschfirma"), kz = NeuerKlient(z, "Erika", "Tausch")
 
         Dim b = Site.Standard.Angemeldet()
         b.Gehe("../importexport/exportAuswahl.aspx?auswahl=kombination")
@@ -152,9 +153,11 @@ Public Class AustauschTests
         Hochladen(bz, datei, "tausch123")
         Assert.True(bz.Adresse.AbsolutePath.EndsWith("importexport/importAbgleich.aspx"), bz.Html)
         Assert.Contains("value='db:" & kz.KID & "'", bz.Html)
+        Assert.Contains("value='db:" & fz.FIID & "'", bz.Html)
+        ' The client is kept as stored, the company is taken from the file (the checked default).
         bz.Sende("btnUebernehmen", Felder("G" & k.KID, "db:" & kz.KID))
         Assert.Contains("Der Import war erfolgreich.", bz.Html)
-        Assert.Equal(1, z.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Tauschfirma").Count)
+        Assert.Equal(2, z.DB.getLFirmen(ObjektRecht.orBESITZER).suchen("Tauschfirma").Count)
         Assert.Equal(1, z.DB.getLKlienten(ObjektRecht.orLESEN).suchen("Erika", "Tausch").Count)
     End Sub
 
