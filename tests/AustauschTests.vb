@@ -1,6 +1,5 @@
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Reflection
 Imports nornetia.Profile
 
 ''' <summary>
@@ -25,7 +24,7 @@ Public Class AustauschTests
                     t = Regex.Replace(t, "key=""" & k(0) & """ value=""[^""]*""", "key=""" & k(0) & """ value=""" & k(1) & """")
                 Next
                 File.WriteAllText(cfg, t)
-                GetType(Site).GetMethod("Starten", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(s, {""})
+                s.Neustart()
                 AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() s.Dispose()
                 _EigeneSite = s
             End If
@@ -52,46 +51,8 @@ Public Class AustauschTests
         Return WebUtility.HtmlDecode(Regex.Match(b.Html, "<span id=""lblMeldung""[^>]*>(.*?)</span>", RegexOptions.Singleline).Groups(1).Value)
     End Function
 
-    ''' <summary>Posts the import form as multipart/form-data with the file (the harness posts url-encoded only).</summary>
     Private Shared Sub Hochladen(ByVal b As Browser, ByVal datei As Byte(), ByVal kennwort As String)
-        Dim grenze = "----nornetia" & Guid.NewGuid().ToString("N")
-        Dim teile As New IO.MemoryStream
-        Dim schreibe = Sub(t As String)
-                           Dim x = Text.Encoding.UTF8.GetBytes(t)
-                           teile.Write(x, 0, x.Length)
-                       End Sub
-        Dim felder As New List(Of KeyValuePair(Of String, String))
-        For Each m As Match In Regex.Matches(b.Html, "<input type=""hidden""[^>]*>")
-            felder.Add(New KeyValuePair(Of String, String)(Browser.Attribut(m.Value, "name"), If(Browser.Attribut(m.Value, "value"), "")))
-        Next
-        felder.Add(New KeyValuePair(Of String, String)("txtPWD", kennwort))
-        felder.Add(New KeyValuePair(Of String, String)("btnImport", "Importieren"))
-        For Each f In felder
-            schreibe("--" & grenze & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
-        Next
-        schreibe("--" & grenze & vbCrLf & "Content-Disposition: form-data; name=""uploadImportdatei""; filename=""export.meltenor""" & vbCrLf & "Content-Type: application/octet-stream" & vbCrLf & vbCrLf)
-        teile.Write(datei, 0, datei.Length)
-        schreibe(vbCrLf & "--" & grenze & "--" & vbCrLf)
-        Dim req = CType(WebRequest.Create(New Uri(b.Adresse, "import.aspx")), HttpWebRequest)
-        req.CookieContainer = CType(GetType(Browser).GetField("Kekse", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(b), CookieContainer)
-        req.UserAgent = "nornetia-tests"
-        req.Referer = b.Adresse.ToString
-        req.Method = "POST"
-        req.ContentType = "multipart/form-data; boundary=" & grenze
-        req.ContentLength = teile.Length
-        Using s = req.GetRequestStream()
-            teile.WriteTo(s)
-        End Using
-        Dim resp As WebResponse
-        Try
-            resp = req.GetResponse()
-        Catch ex As WebException When ex.Response IsNot Nothing
-            resp = ex.Response
-        End Try
-        Using r As New StreamReader(resp.GetResponseStream(), Text.Encoding.UTF8)
-            b.Adresse = resp.ResponseUri
-            b.Html = r.ReadToEnd()
-        End Using
+        b.Sende("btnImport", New Dictionary(Of String, String) From {{"txtPWD", kennwort}}, "uploadImportdatei", datei)
     End Sub
 
     ''' <summary>An export file as export.aspx writes it: the DataSet as UTF-16 XML with schema, DES-encrypted.</summary>

@@ -64,6 +64,11 @@ Public Class Site
         Url = "http://127.0.0.1:" & port & "/"
     End Sub
 
+    ''' <summary>Starts the site again, e.g. after a change of its web.config.</summary>
+    Public Sub Neustart()
+        Starten("")
+    End Sub
+
     Private Sub Starten(ByVal arg As String)
         Dim psi As New ProcessStartInfo(Path.Combine(Repo, "start"), arg)
         psi.UseShellExecute = False
@@ -137,7 +142,8 @@ Public Class Browser
     End Function
 
     ''' <summary>Posts the page's form with the named button pressed; felder overrides values.</summary>
-    Public Function Sende(ByVal knopf As String, Optional ByVal felder As IDictionary(Of String, String) = Nothing) As String
+    Public Function Sende(ByVal knopf As String, Optional ByVal felder As IDictionary(Of String, String) = Nothing,
+                          Optional ByVal dateiFeld As String = Nothing, Optional ByVal datei As Byte() = Nothing) As String
         Dim werte As New List(Of KeyValuePair(Of String, String))
         For Each m As Match In Regex.Matches(Html, "<(input|select|textarea)\b([^>]*)>(.*?)(?=</select>|</textarea>|<)", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
             Dim attr = m.Groups(2).Value
@@ -173,8 +179,24 @@ Public Class Browser
         End If
         Dim form = Regex.Match(Html, "<form[^>]*>", RegexOptions.IgnoreCase)
         Dim ziel = New Uri(Adresse, WebUtility.HtmlDecode(If(Attribut(form.Value, "action"), Adresse.ToString)))
-        Dim daten = String.Join("&", werte.Select(Function(w) Uri.EscapeDataString(w.Key) & "=" & Uri.EscapeDataString(w.Value)))
-        Return Anfrage(ziel, daten, "application/x-www-form-urlencoded")
+        If datei Is Nothing Then
+            Dim daten = String.Join("&", werte.Select(Function(w) Uri.EscapeDataString(w.Key) & "=" & Uri.EscapeDataString(w.Value)))
+            Return Anfrage(ziel, Text.Encoding.UTF8.GetBytes(daten), "application/x-www-form-urlencoded")
+        End If
+        ' multipart/form-data with the file, as a browser posts an upload form
+        Dim grenze = "----nornetia" & Guid.NewGuid().ToString("N")
+        Dim teile As New MemoryStream
+        Dim schreibe = Sub(t As String)
+                           Dim x = Text.Encoding.UTF8.GetBytes(t)
+                           teile.Write(x, 0, x.Length)
+                       End Sub
+        For Each w In werte
+            schreibe("--" & grenze & vbCrLf & "Content-Disposition: form-data; name=""" & w.Key & """" & vbCrLf & vbCrLf & w.Value & vbCrLf)
+        Next
+        schreibe("--" & grenze & vbCrLf & "Content-Disposition: form-data; name=""" & dateiFeld & """; filename=""datei""" & vbCrLf & "Content-Type: application/octet-stream" & vbCrLf & vbCrLf)
+        teile.Write(datei, 0, datei.Length)
+        schreibe(vbCrLf & "--" & grenze & "--" & vbCrLf)
+        Return Anfrage(ziel, teile.ToArray, "multipart/form-data; boundary=" & grenze)
     End Function
 
     Public Shared Function Attribut(ByVal tag As String, ByVal name As String) As String
@@ -183,7 +205,7 @@ Public Class Browser
         Return WebUtility.HtmlDecode(m.Groups(2).Value & m.Groups(3).Value)
     End Function
 
-    Private Function Anfrage(ByVal ziel As Uri, ByVal daten As String, ByVal art As String) As String
+    Private Function Anfrage(ByVal ziel As Uri, ByVal daten As Byte(), ByVal art As String) As String
         Dim req = CType(WebRequest.Create(ziel), HttpWebRequest)
         req.CookieContainer = Kekse
         req.UserAgent = "nornetia-tests"
@@ -192,7 +214,7 @@ Public Class Browser
         If daten IsNot Nothing Then
             req.Method = "POST"
             req.ContentType = art
-            Dim bytes = Text.Encoding.UTF8.GetBytes(daten)
+            Dim bytes = daten
             Using s = req.GetRequestStream()
                 s.Write(bytes, 0, bytes.Length)
             End Using
