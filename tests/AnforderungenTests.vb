@@ -52,14 +52,6 @@ Public Class AnforderungenTests
         db.Dispose()
     End Sub
 
-    Private Shared Function Felder(ByVal ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
     <Fact>
     Public Sub AnlegenBewertenSpeichernUndListen()
         Dim f = NeueFirma("Anf Lager")

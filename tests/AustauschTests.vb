@@ -69,14 +69,6 @@ Public Class AustauschTests
         Return geheim.ToArray
     End Function
 
-    Private Shared Function Felder(ParamArray paare() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i = 0 To paare.Length - 1 Step 2
-            d(paare(i)) = paare(i + 1)
-        Next
-        Return d
-    End Function
-
     Private Shared Function NeueFirma(ByVal b As clsBenutzer, ByVal name As String) As clsFirma
         NeueFirma = New clsFirma(b)
         NeueFirma.FirmaAbteilung = name

@@ -7,14 +7,6 @@ Imports nornetia.Profile
 ''' </summary>
 Public Class ServiceTests
 
-    Private Shared Function Felder(ByVal ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
     Private Shared Function Text(ByVal b As Browser) As String
         Return WebUtility.HtmlDecode(b.Html)
     End Function

@@ -58,14 +58,6 @@ Public Class SucheOrdnerRechteTests
         Return f
     End Function
 
-    Private Shared Function Felder(ByVal ParamArray paare() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i = 0 To paare.Length - 1 Step 2
-            d(paare(i)) = paare(i + 1)
-        Next
-        Return d
-    End Function
-
     ''' <summary>The ticked selection boxes of a list control for the given object IDs.</summary>
     Private Shared Function Ankreuzen(ByVal b As Browser, ByVal ParamArray ids() As Integer) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)

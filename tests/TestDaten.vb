@@ -9,6 +9,15 @@ Public Module TestDaten
     Public Const Kennwort As String = "geheim12"
     Public Const Zweiter As String = "zweiter"
 
+    ''' <summary>Form fields for Browser.Sende from name, value pairs.</summary>
+    Public Function Felder(ByVal ParamArray paare() As String) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i = 0 To paare.Length - 1 Step 2
+            d(paare(i)) = paare(i + 1)
+        Next
+        Return d
+    End Function
+
     Public Function Adapter(ByVal root As String) As clsDBAdapterAccess2002
         Dim dp As New clsDateiParameter(Path.Combine(root, "db", "parameter.par"))
         Return New clsDBAdapterAccess2002(dp.ParamDBAccessKennwort, Path.Combine(root, "db", "meltenor.mdb"))
