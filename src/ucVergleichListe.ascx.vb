@@ -218,8 +218,7 @@ Partial Public MustInherit Class ucVergleichListe
             Zeile("AnzHMDM") = Zeile("anzHM").ToString & "(" & Zeile("anzDM").ToString & ")"
 
             Dim profilVergleichTyp As clsVergleich.pvTyp = CType(Zeile("profilVergleichTyp"), clsVergleich.pvTyp)
-            ' The grid encodes link texts, so the picture carries its own link and goes in a bound column.
-            Zeile("ProfilBild") = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmVergleich & ":" & Zeile("vid").ToString & "'>" & nornetia.Hilfsklassen.clsUtilites.getVergleichProfilBild(profilVergleichTyp, rm) & "</a>"
+            Zeile("ProfilBild") = nornetia.Hilfsklassen.clsUtilites.getVergleichProfilBild(profilVergleichTyp, rm)
             Dim leftsign As String, rightsign As String
             ' For pvtA_AAmin and pvtF_FFmin the over and under counts are swapped and the signs
             ' reversed, so over 3 and under 1 shows "-1/+3" instead of "+3/-1".
@@ -289,20 +288,22 @@ Partial Public MustInherit Class ucVergleichListe
         If SortSpalte = "AnzHMUeber" Then Datentabelle.DefaultView.Sort &= ", AnzHM"
 
         'hier jetzt spalten hinzufügen
-        bColumn = New BoundColumn
-        bColumn.HeaderStyle.Wrap = False
-        bColumn.ItemStyle.HorizontalAlign = HorizontalAlign.Center
-        bColumn.DataField = "ProfilBild"
+        hlColumn = New HyperLinkColumn
+        hlColumn.HeaderStyle.Wrap = False
+        hlColumn.ItemStyle.HorizontalAlign = HorizontalAlign.Center
+        hlColumn.DataTextField = "ProfilBild"
         ' The header links carry sort commands, which reach go() as GET requests and so end up in
         ' sortieren without a postback.
-        bColumn.HeaderText = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmSort & ":profilVergleichTyp'>" & rm.getMeldung("MVergleich", True) & getSortBild("profilVergleichTyp") & "</a>"
-        Liste.columns.Add(bColumn)
+        hlColumn.HeaderText = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmSort & ":profilVergleichTyp'>" & rm.getMeldung("MVergleich", True) & getSortBild("profilVergleichTyp") & "</a>"
+        hlColumn.DataNavigateUrlField = "vid"
+        hlColumn.DataNavigateUrlFormatString = myName & "?" & ID & "cmd=" & Command.cmVergleich & ":" & "{0}"
+        Liste.columns.Add(hlColumn)
 
-        bColumn = New BoundColumn
-        bColumn.HeaderStyle.Wrap = False
-        bColumn.DataField = "LProfilLink"
-        bColumn.HeaderText = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmSort & ":LAnzeigeOhneStand'>" & rm.getMeldung("MProfil1", True) & getSortBild("LAnzeigeOhneStand") & "</a>"
-        Liste.columns.Add(bColumn)
+        hlColumn = New HyperLinkColumn
+        hlColumn.HeaderStyle.Wrap = False
+        hlColumn.DataTextField = "LProfilLink"
+        hlColumn.HeaderText = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmSort & ":LAnzeigeOhneStand'>" & rm.getMeldung("MProfil1", True) & getSortBild("LAnzeigeOhneStand") & "</a>"
+        Liste.columns.Add(hlColumn)
 
         bColumn = New BoundColumn
         bColumn.ItemStyle.HorizontalAlign = HorizontalAlign.Center
@@ -316,11 +317,11 @@ Partial Public MustInherit Class ucVergleichListe
         bColumn.DataFormatString = getShortDateFormatString()
         Liste.columns.Add(bColumn)
 
-        bColumn = New BoundColumn
-        bColumn.HeaderStyle.Wrap = False
-        bColumn.DataField = "RProfilLink"
-        bColumn.HeaderText = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmSort & ":RAnzeigeOhneStand'>" & rm.getMeldung("MProfil2", True) & getSortBild("RAnzeigeOhneStand") & "</a>"
-        Liste.columns.Add(bColumn)
+        hlColumn = New HyperLinkColumn
+        hlColumn.HeaderStyle.Wrap = False
+        hlColumn.DataTextField = "RProfilLink"
+        hlColumn.HeaderText = "<a href='" & myName & "?" & ID & "cmd=" & Command.cmSort & ":RAnzeigeOhneStand'>" & rm.getMeldung("MProfil2", True) & getSortBild("RAnzeigeOhneStand") & "</a>"
+        Liste.columns.Add(hlColumn)
 
         bColumn = New BoundColumn
         bColumn.ItemStyle.HorizontalAlign = HorizontalAlign.Center
