@@ -171,13 +171,13 @@ Public MustInherit Class navigation
             sprache_text = "_" & sm.Benutzer.Sprache
         End If
 
-        If Dir(MapPath("") & "\" & new_datei_name & sprache_text & ".pdf") <> "" Then
+        If Dir(MapPath(".") & "\" & new_datei_name & sprache_text & ".pdf") <> "" Then
             new_datei_name = new_datei_name & sprache_text & ".pdf"
         Else
             new_datei_name = new_datei_name & ".pdf"
         End If
 
-        If Dir(MapPath("") & "\" & new_datei_name) <> "" Then
+        If Dir(MapPath(".") & "\" & new_datei_name) <> "" Then
             ' The path is built with backslashes for Dir, but the href needs forward slashes.
             Lan__NavDokumentation.HRef = new_datei_name.Replace("\", "/")
         Else

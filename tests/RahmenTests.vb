@@ -14,6 +14,18 @@ Public Class RahmenTests
     End Sub
 
     <Fact>
+    Public Sub DokumentationImMenueNurWennDieDateiDaIst()
+        Dim pdf = Path.Combine(Site.Standard.Root, "seiten", "dokumentation", "dokumentation.pdf")
+        Assert.DoesNotContain("dokumentation.pdf", Site.Standard.Angemeldet().Html)
+        File.WriteAllText(pdf, "%PDF-1.4")
+        Try
+            Assert.Contains("href=""../dokumentation/dokumentation.pdf""", Site.Standard.Angemeldet().Html)
+        Finally
+            File.Delete(pdf)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OhneAnmeldungZurueckZumLogin()
         Dim b = Site.Standard.Browser()
         b.Gehe("seiten/service/loginWelcome.aspx")
