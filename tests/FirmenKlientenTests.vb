@@ -22,10 +22,6 @@ Public Class FirmenKlientenTests
     End Function
 
     ''' <summary>The page as text, with the entities of encoded messages decoded.</summary>
-    Private Shared Function Text(ByVal b As Browser) As String
-        Return Net.WebUtility.HtmlDecode(b.Html)
-    End Function
-
     Private Shared Function Eingabe(ByVal b As Browser, ByVal name As String) As String
         Return Regex.Match(b.Html, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value
     End Function
@@ -72,7 +68,7 @@ Public Class FirmenKlientenTests
         b.Sende("btnNeueFirma")
         Assert.EndsWith("seiten/firmen/firma.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnSpeichern", FirmaFelder(b, name))
-        Assert.Contains("Firma wurde gespeichert.", Text(b))
+        Assert.Contains("Firma wurde gespeichert.", b.Text)
         Dim f = FirmaInDb(name)
         Assert.Equal("mittlereBetriebe", f.Betriebsgroesse)
         Assert.Equal("Sonstige", f.Branche)
@@ -82,7 +78,7 @@ Public Class FirmenKlientenTests
         ' Another branch than "Sonstige" drops the detail text.
         Dim branche = Regex.Match(b.Html, "<option[^>]*value=""((?!Sonstige"")[^""]+)""").Groups(1).Value
         b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"txtPOrt", "Neustadt"}, {FeldMit(b, "Sonstige"), branche}})
-        Assert.Contains("Firma wurde gespeichert.", Text(b))
+        Assert.Contains("Firma wurde gespeichert.", b.Text)
         f = FirmaInDb(name)
         Assert.Equal("Neustadt", f.Ort)
         Assert.Equal(branche, f.Branche)
@@ -96,12 +92,12 @@ Public Class FirmenKlientenTests
         b.Sende("btnDruckenFirma")
         Assert.EndsWith("seiten/firmen/firmaDrucken.aspx", b.Adresse.AbsolutePath)
         Assert.Contains(name, b.Html)
-        Assert.Contains("mittlere Betriebe", Text(b))
+        Assert.Contains("mittlere Betriebe", b.Text)
         b.Sende("btnAbbrechen")
         Assert.EndsWith("seiten/firmen/firma.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnLoeschen")
         b.Sende("btnJa")
-        Assert.Contains("Firma wurde gelöscht.", Text(b))
+        Assert.Contains("Firma wurde gelöscht.", b.Text)
         Assert.Null(FirmaInDb(name))
     End Sub
 
@@ -113,14 +109,14 @@ Public Class FirmenKlientenTests
         b.Sende("btnNeuerKlient")
         Assert.EndsWith("seiten/klienten/klient.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnSpeichern", KlientFelder(b, zuname))
-        Assert.Contains("Klient wurde gespeichert.", Text(b))
+        Assert.Contains("Klient wurde gespeichert.", b.Text)
         Dim k = KlientInDb(zuname)
         Assert.Equal("Herr", k.Anrede)
         Assert.Equal(3, k.Status)
         Assert.Equal(#11/9/1970#, k.Geburtsdatum)
 
         b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{FeldMit(b, "Frau"), "Frau"}, {FeldMit(b, "3"), "5"}, {"txtPOrt", "Neustadt"}})
-        Assert.Contains("Klient wurde gespeichert.", Text(b))
+        Assert.Contains("Klient wurde gespeichert.", b.Text)
         k = KlientInDb(zuname)
         Assert.Equal("Frau", k.Anrede)
         Assert.Equal(5, k.Status)
@@ -133,11 +129,11 @@ Public Class FirmenKlientenTests
         b.Sende("btnDruckenKlient")
         Assert.EndsWith("seiten/klienten/klientDrucken.aspx", b.Adresse.AbsolutePath)
         Assert.Contains(zuname, b.Html)
-        Assert.Contains("unbefristet beschäftigt", Text(b))
+        Assert.Contains("unbefristet beschäftigt", b.Text)
         b.Sende("btnAbbrechen")
         b.Sende("btnLoeschen")
         b.Sende("btnJa")
-        Assert.Contains("Klient wurde gelöscht.", Text(b))
+        Assert.Contains("Klient wurde gelöscht.", b.Text)
         Assert.Null(KlientInDb(zuname))
     End Sub
 
@@ -150,12 +146,12 @@ Public Class FirmenKlientenTests
         Dim felder = FirmaFelder(b, name)
         felder("txtPOrt") = ""
         b.Sende("btnSpeichern", felder)
-        Assert.Contains("Bitte füllen Sie alle erforderlichen Felder aus.", Text(b))
+        Assert.Contains("Bitte füllen Sie alle erforderlichen Felder aus.", b.Text)
         felder("txtPOrt") = "Altstadt"
         felder("txtStandTag") = "30"
         felder("txtStandMonat") = "2"
         b.Sende("btnSpeichern", felder)
-        Assert.Contains("Fehler im Datum", Text(b))
+        Assert.Contains("Fehler im Datum", b.Text)
         Assert.Null(FirmaInDb(name))
     End Sub
 
@@ -168,7 +164,7 @@ Public Class FirmenKlientenTests
         Dim felder = KlientFelder(b, zuname)
         felder("txtPGDB_Behinderung") = "101"
         b.Sende("btnSpeichern", felder)
-        Assert.Contains("Bitte eine Zahl zwischen 0 und 100", Text(b))
+        Assert.Contains("Bitte eine Zahl zwischen 0 und 100", b.Text)
         Assert.Null(KlientInDb(zuname))
     End Sub
 

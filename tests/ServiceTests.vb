@@ -7,10 +7,6 @@ Imports nornetia.Profile
 ''' </summary>
 Public Class ServiceTests
 
-    Private Shared Function Text(ByVal b As Browser) As String
-        Return WebUtility.HtmlDecode(b.Html)
-    End Function
-
     ''' <summary>The decoded text of the page's element with this id (a label's message).</summary>
     Private Shared Function Meldung(ByVal b As Browser, ByVal id As String) As String
         Return WebUtility.HtmlDecode(Regex.Match(b.Html, "id=""" & id & """[^>]*>([^<]*)<").Groups(1).Value)
@@ -42,9 +38,9 @@ Public Class ServiceTests
             b.Gehe("seiten/service/login.aspx")
             Assert.Contains("Administrator anlegen", b.Html)
             b.Sende("btnAnlegen", Formular("admin1", ""))
-            Assert.Contains("Bitte füllen Sie alle erforderlichen Felder aus.", Text(b))
+            Assert.Contains("Bitte füllen Sie alle erforderlichen Felder aus.", b.Text)
             b.Sende("btnAnlegen", Formular("admin1", "Vorname"))
-            Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", Text(b))
+            Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", b.Text)
             Assert.False(File.Exists(Path.Combine(s.Root, "db", "parameter.par")))
             Assert.Equal(0, TestDaten.Adapter(s.Root).getBenutzerListe().Rows.Count)
         End Using
@@ -116,13 +112,13 @@ Public Class ServiceTests
         b.Sende("btnNeuerBenutzer")
         Assert.EndsWith("benutzer.aspx?bid=-1", b.Adresse.PathAndQuery)
         b.Sende("btnAnlegen", Formular("svneu", "Vorname"))
-        Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", Text(b))
+        Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", b.Text)
         Assert.Null(TestDaten.Laden(Site.Standard.Root, "svneu"))
 
         b.Gehe("benutzer.aspx?bid=" & u.BID)
         Assert.Contains("value=""svbearbeiten""", b.Html)
         b.Sende("btnSpeichern", Felder("txtVorname", "Anders"))
-        Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", Text(b))
+        Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", b.Text)
         Assert.Equal("Test", Admin().DB.getBenutzer(u.BID).Vorname)
     End Sub
 
@@ -138,7 +134,7 @@ Public Class ServiceTests
         b.Sende("btnLoeschen")
         Assert.EndsWith("service/benutzerLoeschen.aspx", b.Adresse.AbsolutePath)
         b.Sende("btnJa")
-        Assert.Contains("Es wurden 1 Objekte übergeben.", Text(b))
+        Assert.Contains("Es wurden 1 Objekte übergeben.", b.Text)
         Assert.Null(TestDaten.Laden(Site.Standard.Root, "svloeschen"))
         Assert.NotNull(Admin().DB.getFirma(ObjektRecht.orBESITZER, f.FIID))
     End Sub
@@ -186,21 +182,21 @@ Public Class ServiceTests
         b.Gehe("kennwortAendern.aspx?menu=true")
         Dim aendern = Sub(alt As String, neu As String, wiederholt As String) b.Sende("btnAendern", Felder("txtKennwortAlt", alt, "txtKennwort1", neu, "txtKennwort2", wiederholt))
         aendern("falsch12", "neues123", "neues123")
-        Assert.Contains("Kennwort ist falsch.", Text(b))
+        Assert.Contains("Kennwort ist falsch.", b.Text)
         aendern(TestDaten.Kennwort, TestDaten.Kennwort, TestDaten.Kennwort)
-        Assert.Contains("Altes und neues Kennwort sind gleich.", Text(b))
+        Assert.Contains("Altes und neues Kennwort sind gleich.", b.Text)
         aendern(TestDaten.Kennwort, "kurz", "kurz")
-        Assert.Contains("Kennwort muss mindestens aus 6 Zeichen bestehen.", Text(b))
+        Assert.Contains("Kennwort muss mindestens aus 6 Zeichen bestehen.", b.Text)
         aendern(TestDaten.Kennwort, "neues123", "anders12")
-        Assert.Contains("Kennwortbestätigung fehlgeschlagen", Text(b))
+        Assert.Contains("Kennwortbestätigung fehlgeschlagen", b.Text)
         aendern(TestDaten.Kennwort, "neues123", "neues123")
-        Assert.Contains("Daten wurden gespeichert.", Text(b))
+        Assert.Contains("Daten wurden gespeichert.", b.Text)
         Assert.True(TestDaten.Laden(Site.Standard.Root, "svkennwort").Kennwort.gleich("neues123"))
 
         Dim l = Site.Standard.Browser()
         l.Gehe("seiten/service/login.aspx")
         l.Sende("btnAnmelden", Felder("txtBenutzerID", "svkennwort", "txtKennwort", "neues123"))
-        Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", Text(l))
+        Assert.Contains("Ihre Softwarelizenz ist nicht gültig.", l.Text)
     End Sub
 
     <Fact>
@@ -211,7 +207,7 @@ Public Class ServiceTests
         b.Gehe("benutzer_sprache.aspx?menu=true")
         Assert.Contains("value=""de""", b.Html)
         b.Sende("btnAuswaehlen")
-        Assert.Contains("Die Sprache wurde gespeichert.", Text(b))
+        Assert.Contains("Die Sprache wurde gespeichert.", b.Text)
         Assert.Equal("de", TestDaten.Laden(Site.Standard.Root, "svsprache").Sprache)
     End Sub
 

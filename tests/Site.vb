@@ -132,6 +132,13 @@ Public Class Browser
     Public Adresse As Uri
     Public Status As Integer
 
+    ''' <summary>The page with its HTML entities decoded, for checking texts.</summary>
+    Public ReadOnly Property Text As String
+        Get
+            Return WebUtility.HtmlDecode(Html)
+        End Get
+    End Property
+
     Public Sub New(ByVal url As String)
         Basis = New Uri(url)
         Adresse = Basis
@@ -181,13 +188,13 @@ Public Class Browser
         Dim ziel = New Uri(Adresse, WebUtility.HtmlDecode(If(Attribut(form.Value, "action"), Adresse.ToString)))
         If datei Is Nothing Then
             Dim daten = String.Join("&", werte.Select(Function(w) Uri.EscapeDataString(w.Key) & "=" & Uri.EscapeDataString(w.Value)))
-            Return Anfrage(ziel, Text.Encoding.UTF8.GetBytes(daten), "application/x-www-form-urlencoded")
+            Return Anfrage(ziel, System.Text.Encoding.UTF8.GetBytes(daten), "application/x-www-form-urlencoded")
         End If
         ' multipart/form-data with the file, as a browser posts an upload form
         Dim grenze = "----nornetia" & Guid.NewGuid().ToString("N")
         Dim teile As New MemoryStream
         Dim schreibe = Sub(t As String)
-                           Dim x = Text.Encoding.UTF8.GetBytes(t)
+                           Dim x = System.Text.Encoding.UTF8.GetBytes(t)
                            teile.Write(x, 0, x.Length)
                        End Sub
         For Each w In werte
@@ -228,7 +235,7 @@ Public Class Browser
         Using resp
             Status = CInt(resp.StatusCode)
             Adresse = resp.ResponseUri
-            Using r As New StreamReader(resp.GetResponseStream(), Text.Encoding.UTF8)
+            Using r As New StreamReader(resp.GetResponseStream(), System.Text.Encoding.UTF8)
                 Html = r.ReadToEnd()
             End Using
         End Using
