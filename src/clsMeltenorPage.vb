@@ -129,6 +129,14 @@ Public Class clsMeltenorPage
     End Sub
 
     ''' <summary>
+    ''' Writes the page without indentation: Mono puts the writer's tabs before the text of a
+    ''' multi-line box, and the browser would post them back as part of the text.
+    ''' </summary>
+    Protected Overrides Function CreateHtmlTextWriter(ByVal tw As System.IO.TextWriter) As HtmlTextWriter
+        Return New HtmlTextWriter(tw, "")
+    End Function
+
+    ''' <summary>
     ''' Order: tab indexes first, then translation, then the head rewrite. Controls(0) must be a
     ''' LiteralControl that holds the head markup, or the cast fails.
     ''' </summary>

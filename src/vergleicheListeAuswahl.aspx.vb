@@ -54,23 +54,23 @@ Public Class vergleichListeAuswahl
             Exit Sub
         End If
         ' Images go in through InnerHtml, so the returned markup is inserted as is, while labels
-        ' use InnerText and are encoded. Each label key is "M" plus the type suffix, for example
-        ' pvtA_FFmin uses "MA_FFmin".
+        ' use InnerText, which encodes, so their texts are fetched unencoded. Each label key is
+        ' "M" plus the type suffix, for example pvtA_FFmin uses "MA_FFmin".
         CType(imgA_FFmin, System.Web.UI.HtmlControls.HtmlContainerControl).InnerHtml = clsUtilites.getVergleichProfilBildGross(Profile.clsVergleich.pvTyp.pvtA_FFmin, rm)
-        lblA_FFMin.InnerText = rm.getMeldung("MA_FFmin")
+        lblA_FFMin.InnerText = rm.getMeldung("MA_FFmin", False, Nothing)
         CType(imgAA_Fmin, System.Web.UI.HtmlControls.HtmlContainerControl).InnerHtml = clsUtilites.getVergleichProfilBildGross(Profile.clsVergleich.pvTyp.pvtAA_Fmin, rm)
-        lblAA_Fmin.InnerText = rm.getMeldung("MAA_Fmin")
+        lblAA_Fmin.InnerText = rm.getMeldung("MAA_Fmin", False, Nothing)
         CType(imgF_FFMax, System.Web.UI.HtmlControls.HtmlContainerControl).InnerHtml = clsUtilites.getVergleichProfilBildGross(Profile.clsVergleich.pvTyp.pvtF_FFmax, rm)
-        lblF_FFMax.InnerText = rm.getMeldung("MF_FFmax")
+        lblF_FFMax.InnerText = rm.getMeldung("MF_FFmax", False, Nothing)
 
         CType(imgF_FFMin, System.Web.UI.HtmlControls.HtmlContainerControl).InnerHtml = clsUtilites.getVergleichProfilBildGross(Profile.clsVergleich.pvTyp.pvtF_FFmin, rm)
-        lblF_FFMin.InnerText = rm.getMeldung("MF_FFmin")
+        lblF_FFMin.InnerText = rm.getMeldung("MF_FFmin", False, Nothing)
 
         CType(imgA_AAMax, System.Web.UI.HtmlControls.HtmlContainerControl).InnerHtml = clsUtilites.getVergleichProfilBildGross(Profile.clsVergleich.pvTyp.pvtA_AAmax, rm)
-        lblA_AAMax.InnerText = rm.getMeldung("MA_AAmax")
+        lblA_AAMax.InnerText = rm.getMeldung("MA_AAmax", False, Nothing)
 
         CType(imgA_AAMin, System.Web.UI.HtmlControls.HtmlContainerControl).InnerHtml = clsUtilites.getVergleichProfilBildGross(Profile.clsVergleich.pvTyp.pvtA_AAmin, rm)
-        lblA_AAMin.InnerText = rm.getMeldung("MA_AAmin")
+        lblA_AAMin.InnerText = rm.getMeldung("MA_AAmin", False, Nothing)
     End Sub
 
 End Class

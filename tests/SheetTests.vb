@@ -41,6 +41,11 @@ Public Class SheetTests
     Public Sub FaehigkeitsprofilAnlegenSpeichernUndWiederOeffnen()
         Dim k As clsKlient = Nothing
         Dim b = NeuesProfil("Anlegen", k)
+        ' Remark boxes as a browser posts them back: 17 typed, 22 opened and left empty, then two
+        ' more rounds.
+        b.Sende("Command:1:-1:0:17")
+        b.Sende("Command:1:-1:0:22", New Dictionary(Of String, String) From {{"MerkmalBogen$BemerkungWert:0:1", "a" & vbCrLf & "b"}})
+        b.Sende("Command:1:-1:0:22")
         b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"Wert:0:1", "17:4"}})
         Assert.Contains("nicht beurteilt", b.Html)
         b.Sende("btnJa", New Dictionary(Of String, String) From {{"cbAuto", "on"}})
@@ -50,6 +55,8 @@ Public Class SheetTests
         Dim l = Benutzer().DB.getLMerkmale(f)
         Assert.Equal(4, l(17).Wert)
         Assert.Equal("K", l(22).BModus)
+        Assert.Equal("a" & vbCrLf & "b", l(17).Bemerkung)
+        Assert.Equal("", l(22).Bemerkung)
         b.Sende("btnListeAlleFaehigkeiten")
         b.Gehe("faehigkeitenListe.aspx?UcListecmd=1:" & f.ID)
         Assert.Matches("value=""17:4""[^>]*checked", b.Html)

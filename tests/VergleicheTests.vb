@@ -117,7 +117,8 @@ Public Class VergleicheTests
         Assert.Contains(k1.Zuname, b.Html)
         Assert.Contains("Title=""A:3 F:2""", b.Html)
 
-        b.Sende("btnDruckenVer")
+        ' The remark typed here goes round the print pages and comes back as typed.
+        b.Sende("btnDruckenVer", New Dictionary(Of String, String) From {{"txtBemerkung", "Notiz"}})
         Assert.EndsWith("vergleichDrucken.aspx", b.Adresse.AbsolutePath)
         Assert.Contains(k1.Zuname & ", Eva", b.Html)
         b.Sende("btnAbbrechen")
@@ -127,7 +128,7 @@ Public Class VergleicheTests
         Assert.Contains("Bei 2 Hauptmerkmalen liegen die F&#228;higkeiten", b.Html)
         b.Sende("btnAbbrechen")
 
-        b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"txtBemerkung", "Notiz"}})
+        b.Sende("btnSpeichern")
         Assert.EndsWith("vergleichSpeichern.aspx", b.Adresse.AbsolutePath)
         Assert.Contains("Vergleich wurde gespeichert.", b.Html)
         Dim v = Vergleiche(k1).Single
@@ -155,6 +156,7 @@ Public Class VergleicheTests
         Assert.Equal(Vergleiche(k1)(0).VID, Vid(b.Html, k1.Zuname))
 
         b.Gehe("vergleicheListeAuswahl.aspx")
+        Assert.Contains("A-FF - Fokus auf Überforderungen</span>", b.Text)
         b.Gehe(Browser.Attribut(Regex.Match(b.Html, "<a [^>]*v=AFFmin[^>]*>").Value, "href"))
         Assert.Contains(k2.Zuname, b.Html)
         b.Gehe("vergleicheListe.aspx?UcListecmd=1:" & Vid(b.Html, k1.Zuname))
