@@ -33,14 +33,6 @@ Public Class anforderungDaten
     Protected WithEvents meltenorDrpBetriebsgroesse As drpBetriebsgroesse
     Protected WithEvents meltenorDrpBranche As drpBranchen
 
-    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-
-    End Sub
-
-    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
-        InitializeComponent()
-    End Sub
-
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -11,18 +11,6 @@ Imports nornetia.Hilfsklassen
 ''' </summary>
 Public Class anforderungSpeichern : Inherits clsMeltenorPage
 
-#Region " Vom Web Form Designer generierter Code "
-
-    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-
-    End Sub
-
-    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
-        InitializeComponent()
-    End Sub
-
-#End Region
-
     Protected WithEvents btnJa As System.Web.UI.WebControls.Button
     Protected WithEvents btnListeAlleAnforderungen As System.Web.UI.WebControls.Button
     Protected WithEvents btnZurueckAnforderungsmerkmale As System.Web.UI.WebControls.Button
