@@ -110,35 +110,41 @@ Partial Public Class clsDBAdapterAccess2002
 	Private Sub warten()
 		' Ohne Application (Benutzer.App) gibt es keine gemeinsame Warteschlange, auf niemanden ist zu warten.
 		If IsNothing(DBWarteSchlange) Then Exit Sub
-		Dim warteTimer As New Timers.Timer()
-		warteTimer.Interval = 2
-		DBWarteItem.Start = Now
-		DBWarteSchlange.Add(DBWarteItem)
-		While True
-			If DBWarteSchlange(0) Is DBWarteItem Then Exit While
-			If Now.Subtract(DBWarteSchlange(0).Start).Minutes > 5 Then
-				Try
-					Benutzer.App.Lock()
-					DBWarteSchlange.RemoveAt(0)
-				Finally
-					Benutzer.App.UnLock()
-				End Try
-			Else
-				warteTimer.Enabled = True
-				If Now.Subtract(DBWarteItem.Start).Minutes > 5 Then
+		Using warteTimer As New Timers.Timer()
+			warteTimer.Interval = 2
+			DBWarteItem.Start = Now
+			Try
+				Benutzer.App.Lock()
+				DBWarteSchlange.Add(DBWarteItem)
+			Finally
+				Benutzer.App.UnLock()
+			End Try
+			While True
+				If DBWarteSchlange(0) Is DBWarteItem Then Exit While
+				If Now.Subtract(DBWarteSchlange(0).Start).Minutes > 5 Then
 					Try
 						Benutzer.App.Lock()
-						DBWarteSchlange.Remove(DBWarteItem)
+						DBWarteSchlange.RemoveAt(0)
 					Finally
 						Benutzer.App.UnLock()
 					End Try
+				Else
+					warteTimer.Enabled = True
+					If Now.Subtract(DBWarteItem.Start).Minutes > 5 Then
+						Try
+							Benutzer.App.Lock()
+							DBWarteSchlange.Remove(DBWarteItem)
+						Finally
+							Benutzer.App.UnLock()
+						End Try
+						Exit While
+					End If
+				End If
+				If DBWarteSchlange.Count = 0 Then
 					Exit While
 				End If
-			End If
-			If DBWarteSchlange.Count = 0 Then
-				Exit While
-			End If
-		End While
+			End While
+		End Using
 	End Sub
 
 #End Region
@@ -776,7 +782,7 @@ Partial Public Class clsDBAdapterAccess2002
 				End If
 				If getTypFromRID_T(id(2)) = meltenorObjektTyp.meltenorOTAnforderung Then
 					Sql = "SELECT FIID FROM Anforderungen WHERE AID=" + id(2).ToString
-					id(4) = CInt(doSqlScalar_T(Sql))
+					id(3) = CInt(doSqlScalar_T(Sql))
 				ElseIf getTypFromRID_T(id(2)) = meltenorObjektTyp.meltenorOTFaehigkeit Then
 					Sql = "SELECT KID FROM Faehigkeiten WHERE FID=" + id(2).ToString
 					id(4) = CInt(doSqlScalar_T(Sql))
@@ -2257,7 +2263,7 @@ Partial Public Class clsDBAdapterAccess2002
 	''' <param name="LMerkmale">Die Liste mit den Zuordnungen</param>
 	Public Overrides Function add(ByVal profil As clsProfil, _
 		ByVal LMerkmale As clsLMerkmale) As Boolean
-		Dim ORid As Integer
+		Dim ORid As Integer = profil.ID
 		Dim da As New OleDbDataAdapter
 		Dim MyCom As New OleDb.OleDbCommand
 		Dim MyDs As New DataSet
@@ -2343,7 +2349,7 @@ Partial Public Class clsDBAdapterAccess2002
 	''' </summary>
 	''' <param name="ProfilBesitzer">Der Besitzer</param>
 	Public Overrides Function add(ByVal ProfilBesitzer As clsProfilBesitzer) As Boolean
-		Dim ORid As Integer
+		Dim ORid As Integer = ProfilBesitzer.ID
 		Dim da As New OleDbDataAdapter
 		Dim MyCom As New OleDb.OleDbCommand
 		Dim MyDs As New DataSet
@@ -2722,6 +2728,7 @@ Partial Public Class clsDBAdapterAccess2002
 			deleteProfilXMWerte_T(Profil.ID, Profil.Typ)
 			Trans.Commit()
 			Profil = Nothing
+			Return True
 		Catch ex As Exception
 			Trans.Rollback()
 			Throw New clsMeltenorException(ex.Message)
