@@ -57,7 +57,19 @@ Partial Public Class clsDBAdapterOracle8
             Me.commit()
             ' Oracle commits DDL implicitly, so ALTER USER runs only after the hash update has
             ' been committed on its own.
-            Me.doSql("ALTER USER " + oraName(Benutzer.BenutzerID()) + " identified by """ + oraKennwort(KennwortNeu) + """")
+            Try
+                Me.doSql("ALTER USER " + oraName(Benutzer.BenutzerID()) + " identified by """ + oraKennwort(KennwortNeu) + """")
+            Catch
+                ' If ALTER USER fails, the stored hash is set back to the old password.
+                Me._pwd = kennwortAlt
+                Benutzer.Kennwort.Wert = kennwortAlt
+                startTransaction()
+                sp.Transaction = Trans
+                sp.Parameters("pKennwortNeu").Value = Benutzer.Kennwort.Hash
+                sp.ExecuteNonQuery()
+                Me.commit()
+                Throw
+            End Try
             Conn.Close()
             _Connection.ConnectionString = getconnString()
             Benutzer.State = clsBaseDbObject.ObjectState.osNotModified
@@ -274,7 +286,7 @@ Partial Public Class clsDBAdapterOracle8
             .Add(New OracleParameter("pADMIN", OracleType.Number)).Value = bb.Admin
             .Add(New OracleParameter("pSTATUS", OracleType.Number)).Value = bb.Status
             .Add(New OracleParameter("pANZAHLLOGINFEHL", OracleType.Number)).Value = bb.AnzahlLoginFehl
-            .Add(New OracleParameter("pLETZTERLOGINVERSUCH", OracleType.DateTime)).Value = bb.LetzterLoginVersuch
+            .Add(New OracleParameter("pLETZTERLOGINVERSUCH", OracleType.DateTime)).Value = getDBDate(bb.LetzterLoginVersuch)
             .Add(New OracleParameter("pLETZTERLOGIN", OracleType.DateTime)).Value = getDBDate(bb.LetzterLogin)
             .Add(New OracleParameter("pGUELTIGBIS", OracleType.DateTime)).Value = getDBDate(bb.GueltigBis)
             .Add(New OracleParameter("pANGELEGTAM", OracleType.DateTime)).Value = getDBDate(bb.ErstelltAm)
@@ -288,11 +300,13 @@ Partial Public Class clsDBAdapterOracle8
         If Not Benutzer.Admin Then
             Throw (New clsMeltenorException("FMFehler"))
         Else
+            Dim angelegt As Boolean = False
             Try
                 BB.BID = getID("BID")
                 ' The Oracle account and its grants are created before the transaction starts,
                 ' because DDL commits implicitly and could not be rolled back with it.
                 doSql("CREATE USER " + oraName(BB.BenutzerID) + " identified by """ + oraKennwort(BB.Kennwort.Wert) + """ PROFILE ProMeltenor")
+                angelegt = True
 
                 doSql("GRANT meltenorBenutzer TO " + oraName(BB.BenutzerID))
                 doSql("GRANT Connect TO " + oraName(BB.BenutzerID))
@@ -320,7 +334,9 @@ Partial Public Class clsDBAdapterOracle8
             Catch E As Exception
                 rollback()
                 ' Rollback cannot undo the CREATE USER above, so the account is dropped by hand.
-                doSql("DROP USER " + oraName(BB.BenutzerID))
+                If angelegt Then
+                    doSql("DROP USER " + oraName(BB.BenutzerID))
+                End If
                 Throw (E)
             Finally
                 dispose()
@@ -359,7 +375,7 @@ Partial Public Class clsDBAdapterOracle8
                     .Add((New OracleParameter("pKENNWORT", OracleType.VarChar))).Value = BB.Kennwort.Hash
                     .Add((New OracleParameter("pSPRACHE", OracleType.VarChar))).Value = BB.Sprache
                     .Add((New OracleParameter("pZUNAME", OracleType.VarChar, 60))).Value = BB.Zuname
-                    .Add((New OracleParameter("pVORNAME", OracleType.VarChar, 30))).Value = BB.Vorname
+                    .Add((New OracleParameter("pVORNAME", OracleType.VarChar, 60))).Value = BB.Vorname
                     .Add((New OracleParameter("pINSTITUTION", OracleType.VarChar, 60))).Value = BB.Institution
                     .Add((New OracleParameter("pLIZENZIMBA", OracleType.VarChar, 12))).Value = BB.LizenzMELTENOR
                     .Add((New OracleParameter("pLIZENZSOFTWARE", OracleType.VarChar, 255))).Value = BB.LizenzSoftware
@@ -402,16 +418,16 @@ Partial Public Class clsDBAdapterOracle8
                 SC.CommandType = CommandType.StoredProcedure
                 ParameterBenutzer(SC.Parameters, BB)
                 SC.ExecuteNonQuery()
-                ' The Oracle password is changed only when a plain password was entered; an empty
-                ' Wert leaves the account password as it is.
-                If BB.Kennwort.Wert <> "" Then
-                    doSql_T("ALTER USER " + oraName(BB.BenutzerID) + " identified by """ + oraKennwort(BB.Kennwort.Wert) + """")
-                End If
                 ' Users without any right get read access, as new users do.
                 If getRecht_T(0, BB.BID) = ObjektRecht.orKEIN Then
                     addRecht_T(0, BB.BID, ObjektRecht.orLESEN)
                 End If
                 commit()
+                ' The Oracle password is changed only when a plain password was entered; an empty
+                ' Wert leaves the account password as it is.
+                If BB.Kennwort.Wert <> "" Then
+                    doSql("ALTER USER " + oraName(BB.BenutzerID) + " identified by """ + oraKennwort(BB.Kennwort.Wert) + """")
+                End If
                 ' BB is ByRef, so the caller receives the copy freshly read from the database.
                 ' Only when it is the logged-in user is DB attached to it.
                 BB = getBenutzer(BB.BID)
@@ -435,6 +451,8 @@ Partial Public Class clsDBAdapterOracle8
         Else
             Try
                 Dim anzahl As Integer
+                ' Runs before the user's rows are removed and outside the transaction.
+                doSql("DROP USER " + oraName(BB.BenutzerID))
                 startTransaction()
                 Dim SC As New OracleCommand("PKG_Benutzerverwaltung.proc_benutzer_loeschen", Conn)
                 With SC
@@ -449,8 +467,6 @@ Partial Public Class clsDBAdapterOracle8
                     .ExecuteNonQuery()
                     anzahl = CInt(.Parameters("anzObjekte").Value)
                 End With
-                ' Runs after the user's rows are removed and before the commit.
-                doSql_T("DROP USER " + oraName(BB.BenutzerID))
                 commit()
                 Return anzahl
 
