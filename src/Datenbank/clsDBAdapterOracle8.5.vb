@@ -153,7 +153,7 @@ Namespace Datenbank
                     End If
                 Else
                     Select Case recht
-                        Case ObjektRecht.orLESEN
+                        Case Is <> ObjektRecht.orBESITZER
                             sql = "SELECT * FROM meltenor.VergleicheVSel v" & _
                                 " where v.BID=" & Benutzer.BID
 
@@ -384,6 +384,7 @@ Namespace Datenbank
         Protected Overrides Function add_T(ByVal Profil As nornetia.Profile.clsProfil, ByVal LMerkmale As nornetia.Merkmale.clsLMerkmale) As Boolean
 
             save_XMWerte(Profil, LMerkmale)
+            Return True
 
 
         End Function
@@ -391,11 +392,13 @@ Namespace Datenbank
 
             profil.ID = -1
             save_Profil(profil, LMerkmale)
+            Return True
 
         End Function
         Public Overrides Function add(ByVal ProfilBesitzer As nornetia.Profile.clsProfilBesitzer) As Boolean
 
             save_Profilbesitzer(ProfilBesitzer)
+            Return True
 
         End Function
 
