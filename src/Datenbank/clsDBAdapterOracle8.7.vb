@@ -273,7 +273,7 @@ Partial Public Class clsDBAdapterOracle8
             deleteProfilXMWerte(Profil.ID, Profil.Typ)
             Me.Trans.Commit()
             Profil = Nothing
-            Return False
+            Return True
         Catch ex As System.Exception
             Trans.Rollback()
             Throw New nornetia.Hilfsklassen.clsMeltenorException(ex.Message)
