@@ -312,6 +312,7 @@ Namespace Datenbank
                 Return rv
             Catch ex As Exception
                 Me.Trans.Rollback()
+                Throw
             Finally
                 Me.dispose()
             End Try
