@@ -112,6 +112,7 @@ Namespace Datenbank
 
         Public Overrides Function loginAendern(ByVal KennwortNeu As String, _
                                         ByVal kennwortAlt As String) As Boolean
+            Dim serverGeaendert As Boolean = False
             Try
                 loginAendern = False
                 ' The old password is checked against the in-memory user before the server is
@@ -126,10 +127,11 @@ Namespace Datenbank
                     Throw New clsMeltenorException("FMKennwortEntsprichtDenKomplexAnforderungenNicht")
 
                 ' Single quotes are doubled because the values are embedded in SQL text, so a'b is
-                ' sent as a''b. This runs before the transaction, so the rollback below does not
-                ' undo the server password change.
+                ' sent as a''b. This runs before the transaction, which cannot undo it, so the catch
+                ' below sets the server password back when a later step fails.
                 doSql("exec sp_password @old  = '" & Replace(kennwortAlt, "'", "''") & _
                     "', @new= '" & Replace(KennwortNeu, "'", "''") & "'")
+                serverGeaendert = True
 
                 startTransaction()
                 Dim cmdAendern As New SqlCommand("PROC_Benutzer_Kennwort_Aendern", Conn, Trans)
@@ -140,6 +142,7 @@ Namespace Datenbank
                 par.Value = Benutzer.Kennwort.Hash
                 cmdAendern.ExecuteNonQuery()
                 commit()
+                serverGeaendert = False
                 Me._pwd = KennwortNeu
                 ' The connection is closed before its ConnectionString is replaced, since
                 ' SqlConnection only allows that change while closed.
@@ -149,6 +152,14 @@ Namespace Datenbank
                 loginAendern = True
             Catch ex As Exception
                 rollback()
+                If serverGeaendert Then
+                    Benutzer.Kennwort.Wert = kennwortAlt
+                    Try
+                        doSql("exec sp_password @old  = '" & Replace(KennwortNeu, "'", "''") & _
+                            "', @new= '" & Replace(kennwortAlt, "'", "''") & "'")
+                    Catch ex2 As Exception
+                    End Try
+                End If
                 Throw ex
             Finally
                 dispose()
@@ -447,7 +458,7 @@ Namespace Datenbank
                 ' rethrown.
                 Try
                     doSql("exec sp_revokedbaccess  '" & Replace(BB.BenutzerID, "'", "''") & "'")
-                    doSql("exec sp_droplogin '" & Replace(BB.BenutzerID, "'", "''") & "', '" & Replace(BB.Kennwort.Wert, "'", "''") & "'")
+                    doSql("exec sp_droplogin '" & Replace(BB.BenutzerID, "'", "''") & "'")
                 Catch ex2 As Exception
                 End Try
                 Throw ex
@@ -488,8 +499,8 @@ Namespace Datenbank
 
                     .Add(New SqlParameter("@pSPRACHE", SqlDbType.VarChar)).Value = BB.Sprache
                     .Add(New SqlParameter("@pZUNAME", SqlDbType.VarChar, 60)).Value = BB.Zuname
-                    ' Vorname is cut at 30 characters here but at 60 in ParameterBenutzer.
-                    .Add(New SqlParameter("@pVORNAME", SqlDbType.VarChar, 30)).Value = BB.Vorname
+                    ' Vorname is cut at 60 characters here, as in ParameterBenutzer.
+                    .Add(New SqlParameter("@pVORNAME", SqlDbType.VarChar, 60)).Value = BB.Vorname
                     .Add(New SqlParameter("@pINSTITUTION", SqlDbType.VarChar, 60)).Value = BB.Institution
 
 
