@@ -151,7 +151,7 @@ Partial Public Class clsDBAdapterSQL2000
         Catch ex As Exception
             ' Undoes every row already inserted for this table, then passes the error on to the
             ' caller.
-            Trans.Rollback()
+            If _Transaction IsNot Nothing AndAlso _Transaction.Connection IsNot Nothing Then _Transaction.Rollback()
             Throw ex
         Finally
             dispose()
@@ -216,7 +216,7 @@ Partial Public Class clsDBAdapterSQL2000
             Trans.Commit()
 
         Catch ex As Exception
-            Trans.Rollback()
+            If _Transaction IsNot Nothing AndAlso _Transaction.Connection IsNot Nothing Then _Transaction.Rollback()
             Throw ex
         Finally
             dispose()
