@@ -150,7 +150,7 @@ Namespace Datenbank
                     Select Case recht
                         Case ObjektRecht.orBESITZER
                             StrSQL = "SELECT * FROM VergleicheVOwner v WHERE v.BID=" & Benutzer.BID
-                        Case ObjektRecht.orLESEN
+                        Case Else
                             StrSQL = "SELECT * FROM VergleicheVSel v where v.BID=" & Benutzer.BID
                     End Select
                 End If
@@ -359,7 +359,7 @@ Namespace Datenbank
                 dbDataAdapter = New SqlDataAdapter(strSQL, conn)
                 Tabelle = New DataTable
                 dbDataAdapter.Fill(Tabelle)
-                getMerkmalWert = Tabelle.Rows(0).Item(0)
+                If Tabelle.Rows.Count > 0 Then getMerkmalWert = Tabelle.Rows(0).Item(0) Else getMerkmalWert = Nothing
 
             Finally
                 Me.dispose()
