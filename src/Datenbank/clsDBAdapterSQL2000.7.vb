@@ -296,6 +296,7 @@ Namespace Datenbank
                 ' Clears only this method's copy of the reference; the caller's variable still
                 ' points at the profile.
                 Profil = Nothing
+                Return True
 
             Catch ex As Exception
                 Trans.Rollback()
@@ -333,7 +334,7 @@ Namespace Datenbank
             Try
 
                 Dim dt As DataTable
-                dt = getTable("SELECT Suchkriterien FROM SucheVSel WHERE Bereich=" & S.Typ)
+                dt = getTable("SELECT Suchkriterien FROM SucheVSel WHERE BID=" & Benutzer.BID & " AND Bereich=" & S.Typ)
 
                 ' Zero or several matching rows leave S unchanged.
                 If dt.Rows.Count <> 1 Then
@@ -363,7 +364,7 @@ Namespace Datenbank
 
                 Dim sel_cmd As String
 
-                sel_cmd = "SELECT BID,Bereich, Suchkriterien FROM SucheVSel WHERE Bereich=" & S.Typ
+                sel_cmd = "SELECT BID,Bereich, Suchkriterien FROM SucheVSel WHERE BID=" & Benutzer.BID & " AND Bereich=" & S.Typ
 
                 da.SelectCommand = getCommandTrans(sel_cmd)
                 Dim ups_cmd As SqlCommand
