@@ -86,17 +86,19 @@ Namespace Datenbank
                 ' A transaction whose Connection is still set has not been committed or rolled
                 ' back, so closing commits any pending work instead of discarding it.
                 If Not _Transaction Is Nothing Then
-                    If Not _Transaction.Connection Is Nothing Then
-                        _Transaction.Commit()
-                    End If
-                    _Transaction = Nothing
+                    Try
+                        If Not _Transaction.Connection Is Nothing Then
+                            _Transaction.Commit()
+                        End If
+                    Finally
+                        _Transaction = Nothing
+                    End Try
                 End If
+
+            Finally
                 If Not _Connection.State = ConnectionState.Closed Then
                     _Connection.Close()
                 End If
-
-            Catch ex As Exception
-
             End Try
         End Sub
 
@@ -327,6 +329,7 @@ Namespace Datenbank
 
             Catch ex As Exception
                 Trans.Rollback()
+                Throw
             Finally
                 dispose()
             End Try
