@@ -81,11 +81,6 @@ Namespace Datenbank
             ' Every exception in here is caught and dropped, so close never reports a failure to
             ' Dispose.
             Try
-                If j.State <> 0 Then
-
-                    j.Close()
-                End If
-
                 ' The commit only runs while the transaction still reports a connection. Once the
                 ' commit returns, k is cleared, so the next Trans access begins a new transaction.
                 If Not k Is Nothing Then
@@ -93,6 +88,11 @@ Namespace Datenbank
                         k.Commit()
                     End If
                     k = Nothing
+                End If
+
+                If j.State <> 0 Then
+
+                    j.Close()
                 End If
             Catch ex As Exception
             End Try
