@@ -57,6 +57,7 @@ Public MustInherit Class drpBetriebsgroesse
         ' value suchen
         For Each lst In l.Items()
             If lst.Value = _wert Then
+                l.ClearSelection()
                 lst.Selected = True
                 Exit Sub
             End If
