@@ -166,11 +166,11 @@ Public Class clsConverter
 			For Each aColumn In aDt.Columns
 				prop = aVal.GetType.GetProperty(aColumn.ColumnName, BindingFlags.IgnoreCase Or BindingFlags.Instance Or BindingFlags.Public)
 				If Not IsNothing(prop) Then
-					aColumn.DataType = Type.GetType(prop.PropertyType.FullName)
+					aColumn.DataType = prop.PropertyType
 				Else
 					Fld = aVal.GetType.GetField(aColumn.ColumnName, BindingFlags.IgnoreCase Or BindingFlags.Instance Or BindingFlags.Public)
 					If Not IsNothing(Fld) Then
-						aColumn.DataType = Type.GetType(Fld.FieldType.FullName)
+						aColumn.DataType = Fld.FieldType
 					Else
 						aColumn.DataType = GetType(String)
 					End If
@@ -374,7 +374,7 @@ Public Class clsConverter
 		If IsDate(aObjekt) Then
 			stringToDate = CType(aObjekt, Date)
 		Else
-			Date.Parse(aObjekt, Thread.CurrentThread.CurrentCulture.DateTimeFormat)
+			stringToDate = Date.Parse(aObjekt, Thread.CurrentThread.CurrentCulture.DateTimeFormat)
 		End If
 
 	End Function
@@ -391,7 +391,7 @@ Public Class clsConverter
 		Dim aEx As Exception
 		Try
 			aDtAr = DeDateString.Split(CType("."c, Char))
-			If CType(aDtAr(2), Integer) < 2 Then
+			If aDtAr(2).Trim().Length < 2 Then
 				' Mindestens zweistelliges jahr wird gefordert, andernfalls gibt es einen leeren String zurueck
 				' was einem leeren Datum entspricht.
 				fromDeDateStringToDate = Ok
@@ -436,7 +436,7 @@ Public Class clsConverter
 		If IsDate(aObjekt) Then
 			objektToDate = CType(aObjekt, Date)
 		Else
-			Date.Parse(aObjekt.ToString, Thread.CurrentThread.CurrentCulture.DateTimeFormat)
+			objektToDate = Date.Parse(aObjekt.ToString, Thread.CurrentThread.CurrentCulture.DateTimeFormat)
 		End If
 
 	End Function
