@@ -247,6 +247,7 @@ Public Class clsDateiParameter
 
 		Catch
 			oStream = getDefaultXML()
+			Throw
 		Finally
 			_DatensetParameter = New DataSet()
 			Dim aSettings As New XmlReaderSettings
