@@ -28,7 +28,7 @@ Public Class clsMeltenorException
                 NummerDBMeldung = CInt(Mid(Message, 5, 5)) ' nimm fünf Zeichen von Meldung ab Stelle 5
             ElseIf InStr(Message, "SQL-", vbBinaryCompare) > 0 Then
                 dbmeldung = True
-                NummerDBMeldung = CInt(Mid(Message, 1, 5)) ' nimm fünf Zeichen von Meldung ab Stelle 1
+                NummerDBMeldung = CInt(Mid(Message, 5, 5)) ' nimm fünf Zeichen von Meldung ab Stelle 5
             End If
             ' Oracle's own error numbers lie below 20000, so only numbers from 20001 up keep the
             ' flag. With neither prefix the number stays 0 and the flag stays False.
