@@ -103,9 +103,9 @@ Public Class clsRechteverwaltung
 
 
     Public Sub reset()
-        ' DataTable.Reset clears rows, columns and the primary key, so the table must be refilled
-        ' before getRecht or setRecht are used again.
-        _RechteTable.Reset()    'Alle Änderungen werden verworfen.
+        ' DataTable.RejectChanges returns the rows to their last accepted state; columns and the
+        ' primary key stay, so getRecht and setRecht keep working.
+        _RechteTable.RejectChanges()    'Alle Änderungen werden verworfen.
     End Sub
 
     ''' <summary>
