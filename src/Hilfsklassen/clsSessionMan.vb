@@ -365,7 +365,7 @@ Public Class clsSessionMan
             AppMan._Application.Lock()
 
             AppRow = AppMan.Sessions.Rows.Find(Session.SessionID)
-            If (CInt(AppRow("Anmeldung")) = -1) Then
+            If IsNothing(AppRow) OrElse (CInt(AppRow("Anmeldung")) = -1) Then
                 S.Response.Clear()
                 Session.Abandon()
                 S.Response.Redirect("../service/login.aspx")
