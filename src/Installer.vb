@@ -131,6 +131,7 @@ Imports System.IO
                 ' The connection only tests whether the computer name answers on the port. On any
                 ' failure the URL falls back to localhost.
                 Dim tcpClient As New System.Net.Sockets.TcpClient(ComputerNameStartUrl, CInt(Port))
+                tcpClient.Close()
 
             Catch
 
@@ -155,7 +156,9 @@ Imports System.IO
 
         ' ProductType is "LanmanNT" on a domain controller. Workstations and member servers report
         ' other values.
-        lProduktTyp = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\ProductOptions").GetValue("ProductType"))
+        Dim rkOptionen As RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Control\ProductOptions")
+        lProduktTyp = CStr(rkOptionen.GetValue("ProductType"))
+        rkOptionen.Close()
 
         If lProduktTyp.ToLower = "lanmannt" Then DomainController = True
 
@@ -504,6 +507,7 @@ Imports System.IO
 
         rkLocalMachine = Microsoft.Win32.Registry.LocalMachine
         rkAspNet = rkLocalMachine.OpenSubKey("SOFTWARE\Microsoft\ASP.NET")
+        If IsNothing(rkAspNet) Then Return "\"
 
         ' Die aktuelle Version ermitteln
         Dim lVersion As String = CStr(rkAspNet.GetValue("RootVer"))
@@ -516,6 +520,7 @@ Imports System.IO
                 lVersion = s
                 rkPfad = rkAspNet.OpenSubKey(lVersion)
                 getFrameworkPfad = CStr(rkPfad.GetValue("Path"))
+                rkPfad.Close()
                 If Not IsNothing(getFrameworkPfad) Then Exit For
 
             Next
@@ -528,9 +533,11 @@ Imports System.IO
                 getFrameworkPfad = ""
             Else
                 getFrameworkPfad = CStr(rkPfad.GetValue("Path"))
+                rkPfad.Close()
             End If
 
         End If
+        rkAspNet.Close()
 
         ' Den auszugebenden Pfad zurechtmachen
         getFrameworkPfad = Trim(getFrameworkPfad)
