@@ -310,6 +310,7 @@ Public Class clsBogenGenerator
                     C.Controls.Add(Definitiontxt)
                 Else
                     T = New Label
+                    T.Text = GruppeName
                     C.Controls.Add(T)
                 End If
                 R.Cells.Add(C)
@@ -789,7 +790,7 @@ Public Class clsBogenGenerator
                                     Dim Check As CheckBox
                                     Check = New CheckBox
                                     Check.ID = "Such" & Treatment & ":" & i.ToString
-                                    Check.Checked = Merkmal1.SuchWerte.Contains(i.ToString)
+                                    Check.Checked = Not IsNothing(Merkmal1.SuchWerte) AndAlso Merkmal1.SuchWerte.Contains(i.ToString)
                                     C.Controls.Add(Check)
                                 Case AnzeigeModus.amNormal
                                     RB = New HtmlControls.HtmlInputRadioButton
@@ -839,7 +840,7 @@ Public Class clsBogenGenerator
                                     Dim Check As CheckBox
                                     Check = New CheckBox
                                     Check.ID = "Such" & Treatment & ":" & i.ToString
-                                    Check.Checked = MerkmalV.SuchWerte.Contains(i.ToString)
+                                    Check.Checked = Not IsNothing(MerkmalV.SuchWerte) AndAlso MerkmalV.SuchWerte.Contains(i.ToString)
                                     C.Controls.Add(Check)
                             End Select
                             If i = Mittel Then
@@ -864,7 +865,7 @@ Public Class clsBogenGenerator
                                 Dim Check As CheckBox
                                 Check = New CheckBox
                                 Check.ID = "Such" & Treatment & ":" & i.ToString
-                                Check.Checked = Merkmal1.SuchWerte.Contains(i.ToString)
+                                Check.Checked = Not IsNothing(Merkmal1.SuchWerte) AndAlso Merkmal1.SuchWerte.Contains(i.ToString)
                                 C.Controls.Add(Check)
                             Case AnzeigeModus.amNormal
                                 RB = New HtmlControls.HtmlInputRadioButton
@@ -899,7 +900,7 @@ Public Class clsBogenGenerator
                                 Dim Check As CheckBox
                                 Check = New CheckBox
                                 Check.ID = "Such" & Treatment & ":" & i.ToString
-                                Check.Checked = MerkmalV.SuchWerte.Contains(i.ToString)
+                                Check.Checked = Not IsNothing(MerkmalV.SuchWerte) AndAlso MerkmalV.SuchWerte.Contains(i.ToString)
                                 C.Controls.Add(Check)
                         End Select
                         If i = Mittel Then
