@@ -209,7 +209,7 @@ Namespace Merkmale
         Public Overrides Function manuellgeaendert() As Boolean
             Dim locRueckgabe As Boolean = False
             If DetailListe IsNot Nothing Then
-                If LWert.Trim().Length <> 0 Then
+                If Trim(LWert).Length <> 0 Then
                     Select Case CType(Profil, clsVergleich).profilVergleichTyp
                         Case clsVergleich.pvTyp.pvtAA_Fmin, clsVergleich.pvTyp.pvtA_FFmin
                             locRueckgabe = (((getLWert() - getRWert()) * -1) = Wert) = False
