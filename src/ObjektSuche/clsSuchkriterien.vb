@@ -33,7 +33,7 @@ Namespace ObjektSuche
       If Value = "*" Then
         checkAusgabe = "%"
       Else
-        checkAusgabe = Value
+        checkAusgabe = Value & ""
       End If
       checkAusgabe = checkAusgabe.Replace("'", "''")
     End Function
