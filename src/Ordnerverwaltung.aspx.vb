@@ -460,6 +460,7 @@ Public Class Ordnerverwaltung
     Private Sub KopierenAnzeigen()
         Dim li As ListItem
         'Create ListContent
+        Me.lstCopyTarget.Items.Clear()
         For Each li In os.showNodesAsListItems
             Me.lstCopyTarget.Items.Add(li)
         Next
@@ -484,6 +485,7 @@ Public Class Ordnerverwaltung
     Private Sub VerschiebenAnzeigen()
         Dim li As ListItem
 
+        Me.lstMoveTarget.Items.Clear()
         For Each li In os.showNodesAsListItems
             Me.lstMoveTarget.Items.Add(li)
         Next
@@ -518,6 +520,7 @@ Public Class Ordnerverwaltung
 
         If strMeldung = "" Then
             os.moveElement(intID)
+            VerschiebenVerstecken()
             OrdnerstrukturAnzeigen()
         Else
             lblMoveError.Text = rm.getMeldung(strMeldung)
@@ -543,6 +546,7 @@ Public Class Ordnerverwaltung
             lblCopyError.Text = Hilfsklassen.clsConverter.strToHTMLBR(ex.Message)
         Finally
             If b Then
+                KopierenVerstecken()
                 OrdnerstrukturAnzeigen()
             Else
                 KopierenAnzeigen()
