@@ -99,7 +99,7 @@ Namespace Profile
             For Each F In Me.Values
                 If F.ID = 0 Then F_delete = F
             Next
-            If F_delete IsNot Nothing Then Remove(F_delete.ID)
+            If F_delete IsNot Nothing Then Remove(F_delete.FIID)
         End Sub
 
 #End Region
