@@ -241,10 +241,10 @@ Public Class VergleicheTests
         Assert.Equal(3, a1.MerkmalListe(17).Wert)
         Dim vMax As New clsVergleich(-1, a1, a2, clsVergleich.pvTyp.pvtA_AAmax, b)
         Dim vMin As New clsVergleich(-1, a1, a2, clsVergleich.pvTyp.pvtA_AAmin, b)
-        ' The details differ by 2 and -2: the max type takes the lowest, the min type the highest.
-        Assert.Equal(-2, vMax.MerkmalListe(17).Wert)
-        Assert.Equal(2, vMin.MerkmalListe(17).Wert)
-        Assert.Equal({1, 2, 1, 1}, {vMax.anzHMUeber, vMax.anzDM, vMax.anzDMUeber, vMax.anzDMUnter})
+        ' The details differ by 2 and -2: the max type takes the highest, the min type the lowest.
+        Assert.Equal(2, vMax.MerkmalListe(17).Wert)
+        Assert.Equal(-2, vMin.MerkmalListe(17).Wert)
+        Assert.Equal({0, 2, 1, 1}, {vMax.anzHMUeber, vMax.anzDM, vMax.anzDMUeber, vMax.anzDMUnter})
         ' A main value set by hand keeps the plain difference.
         a1.MerkmalListe(17).Wert = 5
         Assert.Equal(2, New clsVergleich(-1, a1, a2, clsVergleich.pvTyp.pvtA_AAmax, b).MerkmalListe(17).Wert)

@@ -287,9 +287,9 @@ Namespace Profile
     Public ReadOnly Property Modus() As pvModus
       Get
         Select Case profilVergleichTyp
-          Case pvTyp.pvtA_FFmin, pvTyp.pvtAA_Fmin, pvTyp.pvtA_AAmax, pvTyp.pvtF_FFmax
+          Case pvTyp.pvtA_FFmin, pvTyp.pvtAA_Fmin, pvTyp.pvtA_AAmin, pvTyp.pvtF_FFmin
             Return pvModus.pvModusMin
-          Case pvTyp.pvtA_AAmin, pvTyp.pvtF_FFmin
+          Case pvTyp.pvtA_AAmax, pvTyp.pvtF_FFmax
             Return pvModus.pvModusMax
           Case Else
             Return pvModus.pvNoModus
