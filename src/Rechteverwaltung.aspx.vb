@@ -246,23 +246,23 @@ Public Class Rechteverwaltung
             Case meltenorObjektTyp.meltenorOTAnforderung
                 ObjektTypBez = rm.getMeldung("MAnforderung", True, Nothing)
                 sm.AnforderungenListe.SelectedID = sm.Rechteverwaltung.ID
-                Anzeige = sm.AnforderungenListe.SelectedItem.Anzeige
+                Anzeige = Server.HtmlEncode(sm.AnforderungenListe.SelectedItem.Anzeige)
             Case meltenorObjektTyp.meltenorOTFaehigkeit
                 ObjektTypBez = rm.getMeldung("MFaehigkeit", True, Nothing)
                 sm.FaehigkeitenListe.SelectedID = sm.Rechteverwaltung.ID
-                Anzeige = sm.FaehigkeitenListe.SelectedItem.Anzeige
+                Anzeige = Server.HtmlEncode(sm.FaehigkeitenListe.SelectedItem.Anzeige)
             Case meltenorObjektTyp.meltenorOTFirma
                 ObjektTypBez = rm.getMeldung("MFirma", True, Nothing)
                 sm.FirmenListe.SelectedID = sm.Rechteverwaltung.ID
-                Anzeige = sm.FirmenListe.SelectedItem.Anzeige
+                Anzeige = Server.HtmlEncode(sm.FirmenListe.SelectedItem.Anzeige)
             Case meltenorObjektTyp.meltenorOTKlient
                 ObjektTypBez = rm.getMeldung("MKlient", True, Nothing)
                 sm.KlientenListe.SelectedID = sm.Rechteverwaltung.ID
-                Anzeige = sm.KlientenListe.SelectedItem.Anzeige
+                Anzeige = Server.HtmlEncode(sm.KlientenListe.SelectedItem.Anzeige)
             Case meltenorObjektTyp.meltenorOTVergleich
                 ObjektTypBez = rm.getMeldung("MVergleich", True, Nothing)
                 sm.VergleichListe.SelectedID = sm.Rechteverwaltung.ID
-                Anzeige = sm.VergleichListe.SelectedItem.Anzeige
+                Anzeige = Server.HtmlEncode(sm.VergleichListe.SelectedItem.Anzeige)
 
             Case meltenorObjektTyp.meltenorOTKombination
                 ObjektTypBez = ""
