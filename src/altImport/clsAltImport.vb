@@ -592,7 +592,7 @@ Public Class clsAltImport
 
         Dim Kl As nornetia.Profile.clsKlient
         Dim dt As New DataTable
-        Dim cult As System.Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo = Me.cult
         Dim sHtml As String = ""
         Try
             setWindowsImpersonationContext()
@@ -615,7 +615,7 @@ Public Class clsAltImport
                     Kl.Zuname = nz(.Item("Zuname"), "").ToString.Trim
                     Kl.Vorname = nz(.Item("Vorname"), "").ToString.Trim
                     Kl.Geburtsdatum = CDate(nz(.Item("Geburtsdatum")))
-                    If Kl.Geburtsdatum.Year < 1 Then Kl.Geburtsdatum = New Date(1900, 1, 1)
+                    If Kl.Geburtsdatum.Year < 2 Then Kl.Geburtsdatum = New Date(1900, 1, 1)
                     Kl.ICD_Diagnose = nz(.Item("ICD_Diagnose"), "").ToString
                     Kl.Hauptdiagnose = nz(.Item("Hauptdiagnose"), "").ToString
                     Kl.Diagnose = nz(.Item("Diagnose"), "").ToString
@@ -737,7 +737,7 @@ Public Class clsAltImport
         Dim Anf As nornetia.Profile.clsAnforderung
         Dim MList As nornetia.Merkmale.clsLMerkmale
         Dim dt As New DataTable
-        Dim cult As System.Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo = Me.cult
         Dim sHtml As String = ""
         Try
             setWindowsImpersonationContext()
@@ -913,7 +913,7 @@ Public Class clsAltImport
         Dim Faeh As nornetia.Profile.clsFaehigkeit
         Dim MList As nornetia.Merkmale.clsLMerkmale
         Dim dt As New DataTable
-        Dim cult As System.Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo = Me.cult
         Dim sHtml As String = ""
         Try
             setWindowsImpersonationContext()
@@ -1069,7 +1069,7 @@ Public Class clsAltImport
         Dim ver As nornetia.Profile.clsVergleich
         Dim MList As nornetia.Merkmale.clsLMerkmale
         Dim dt As New DataTable
-        Dim cult As System.Globalization.CultureInfo
+        Dim cult As System.Globalization.CultureInfo = Me.cult
         Dim sHtml As String = ""
         Try
             setWindowsImpersonationContext()
@@ -1102,6 +1102,8 @@ Public Class clsAltImport
                     If ver.ErstelltAm.Year < 2 Then ver.ErstelltAm = New Date(1900, 1, 1)
 
                     Dim ltype As String = nz(.Item("Typ"), "").ToString
+                    profilA = Nothing
+                    profilF = Nothing
                     If ltype = "AA" Then
                         'Strucktur AA
                         'old: AIdent, FIdent
