@@ -133,10 +133,10 @@ Public Class alteMeltenorImport
     Private Sub refreshSetzen()
         Dim pos As Integer = 0
         With CType(Me.Page.Controls(0), LiteralControl)
-            If .Text.ToUpper.IndexOf("'test reload vorhanden") < 0 Then
+            If .Text.ToUpper.IndexOf("'TEST RELOAD VORHANDEN") < 0 Then
                 pos = .Text.ToUpper.IndexOf("</HEAD>")
                 If pos > 0 Then
-                    .Text = .Text.Insert(pos - 1, vbscript)
+                    .Text = .Text.Insert(pos, vbscript)
                 End If
             End If
         End With
