@@ -404,9 +404,11 @@ Public Class benutzer
             SeiteNachBenutzer(sm.BenutzerBearbeitung)
         Catch ex As clsMeltenorException
             lblMeldung.Text = rm.getMeldung(ex)
+            Exit Sub
 
         Catch ex As Exception
             lblMeldung.Text = ex.Message
+            Exit Sub
         End Try
 
         'elemente deaktivieren
