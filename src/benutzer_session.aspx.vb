@@ -165,6 +165,7 @@ Public Class benutzerSession
     ''' Checked sessions are marked with Anmeldung = -1, but never the caller's own session.
     ''' </summary>
     Private Sub btnUserAbmelden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBenutzerAbmelden.Click
+        If sm.Benutzer.Admin = False Then Exit Sub
         Dim row As DataRow
         Try
             am._Application.Lock()
@@ -190,6 +191,7 @@ Public Class benutzerSession
     ''' unchanged.
     ''' </summary>
     Private Sub btnDoppelteAnmeldung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDoppelteAnmeldung.Click
+        If sm.Benutzer.Admin = False Then Exit Sub
         Dim row As DataRow
         Try
             Application.Lock()
@@ -204,8 +206,8 @@ Public Class benutzerSession
                     End With
                 Next
             Else
-                am.DoppelteAnmeldung = True
                 sm.Benutzer.DB.DoppelteAnmeldung = True
+                am.DoppelteAnmeldung = True
             End If
         Catch ex As clsMeltenorException
             lblMeldung.Text = rm.getMeldung(ex)
@@ -225,6 +227,7 @@ Public Class benutzerSession
     End Sub
 
     Private Sub btnKomprimieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKomprimieren.Click
+        If sm.Benutzer.Admin = False Then Exit Sub
         If TypeOf sm.Benutzer.DB Is clsDBAdapterAccess2002 Then
             Try
                 am._Application.Lock()
