@@ -111,7 +111,7 @@ Public Class clsAbbruchStack
         ' of refusing the push.
         If myStack.Count = myStack.Capacity Then
             myStack.RemoveAt(0)
-            myStack.TrimToSize()
+            myStack.Capacity = myStack.Count + 1
         End If
         myStack.Add(n)
     End Sub
