@@ -119,13 +119,13 @@ Public Class clsMeltenorPage
     End Sub
 
     Protected Overrides Function LoadPageStateFromPersistenceMedium() As Object
-        ' The view state is kept in the session under one key. Every page of a session shares
-        ' it, and each save replaces whatever the last page stored.
-        Return Session("ViewState")
+        ' The view state is kept in the session under a key of its own for each page, so a
+        ' postback never loads what another page saved.
+        Return Session("ViewState" & Request.Path)
     End Function
 
     Protected Overrides Sub SavePageStateToPersistenceMedium(ByVal viewState As Object)
-        Session("ViewState") = viewState
+        Session("ViewState" & Request.Path) = viewState
     End Sub
 
     ''' <summary>

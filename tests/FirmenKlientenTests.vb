@@ -83,10 +83,16 @@ Public Class FirmenKlientenTests
         Assert.Equal("Neustadt", f.Ort)
         Assert.Equal(branche, f.Branche)
         Assert.True(String.IsNullOrEmpty(f.BrancheDetail))
+        ' After the print page opened beside it, this page's form still posts with its own view state.
+        Dim seite = b.Html, adresse = b.Adresse
+        b.Gehe("firmaDrucken.aspx")
+        b.Html = seite : b.Adresse = adresse
+        b.Sende("btnSpeichern", New Dictionary(Of String, String) From {{"txtPOrt", "Mittelstadt"}})
+        Assert.Equal("Mittelstadt", FirmaInDb(name).Ort)
 
         b.Gehe("firmenListe.aspx")
         Assert.Contains(name, b.Html)
-        Assert.Contains("Neustadt", b.Html)
+        Assert.Contains("Mittelstadt", b.Html)
         b.Gehe("firmenListe.aspx?UcListecmd=1:" & f.FIID)
         Assert.Contains("value=""" & name & """", b.Html)
         b.Sende("btnDruckenFirma")
