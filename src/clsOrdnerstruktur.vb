@@ -553,7 +553,7 @@ Public MustInherit Class clsTreeElement
     Friend _CSSClassRow As String
     Public Property CSSClassRow() As String
         Get
-            If _CSSClass = "" And Not _Parent Is Nothing Then
+            If _CSSClassRow = "" And Not _Parent Is Nothing Then
                 Return _Parent.CSSClassRow
             Else
                 Return _CSSClassRow
