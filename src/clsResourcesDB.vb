@@ -316,7 +316,7 @@ Public Class clsResourcesDB
             cmd.CommandText = "SELECT * FROM Sprachen "
             adp.SelectCommand = cmd
             Dim ds As New DataSet("resources")
-            adp.Fill(ds)
+            adp.Fill(ds, "Sprachen")
             dt = ds.Tables("Sprachen")
 
 
