@@ -57,6 +57,7 @@ Partial Public MustInherit Class c
         ' value suchen
         For Each l In drpArbeitsmarkt.Items()
             If l.Value = _wert Then
+                drpArbeitsmarkt.ClearSelection()
                 l.Selected = True
                 Exit Sub
             End If
