@@ -376,13 +376,14 @@ Public Class export : Inherits clsMeltenorPage
         End If
 
         '**** Löschen der nicht benötigten Spalten
-        sm.Export.DataTableBenutzer.Columns.Remove("BID")
-        sm.Export.DataTableBenutzer.Columns.Remove("HTML")
-        sm.Export.DataTableBenutzer.Columns.Remove("HTMLDelete")
-        sm.Export.DataTableBenutzer.Columns.Remove("Delete")
+        Dim tabelleBenutzer As DataTable = sm.Export.DataTableBenutzer.Copy()
+        tabelleBenutzer.Columns.Remove("BID")
+        tabelleBenutzer.Columns.Remove("HTML")
+        tabelleBenutzer.Columns.Remove("HTMLDelete")
+        tabelleBenutzer.Columns.Remove("Delete")
 
         '*** hinzufügen der Benutzertabelle
-        DSexport.Tables.Add(sm.Export.DataTableBenutzer)
+        DSexport.Tables.Add(tabelleBenutzer)
 
         'Neu 20031202
         '*** setzen der TeilnehmerfirmenIDs auf 0,
@@ -457,9 +458,11 @@ Public Class export : Inherits clsMeltenorPage
             sm.Export.ExportFileName = ExportFileName
             sm.Export.ExportFileNamePath = ExportFileNamePath
         Catch ex
-            If IO.File.Exists(sm.Export.ExportFileNamePath) Then
-                IO.File.Delete(sm.Export.ExportFileNamePath)
+            CStream.Close()
+            If IO.File.Exists(ExportFileNamePath) Then
+                IO.File.Delete(ExportFileNamePath)
             End If
+            Throw
         Finally
             CStream.Close()
         End Try
