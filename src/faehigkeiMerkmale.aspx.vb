@@ -46,9 +46,10 @@ Partial Public Class faehigkeiMerkmale
         btnAbbrechen.Visible = sm.abbruchStack.kannAbbrechen(Me)
         btnAbbrechen_2.Visible = btnAbbrechen.Visible
         Select Case fae.State
-            ' For new profiles only the delete button is hidden; the save button keeps its
-            ' visibility from the markup or view state.
+            ' For new profiles only the delete button is hidden; the save button is shown again
+            ' here, so a previous Melba view does not leave it hidden.
             Case clsBaseDbObject.ObjectState.osNew, clsBaseDbObject.ObjectState.osNewModified
+                btnSpeichern.Visible = True
                 btnLoeschen.Visible = False
             Case Else
                 btnSpeichern.Visible = fae.RechtSchreiben

@@ -84,6 +84,9 @@ Public Class SheetTests
         b.Sende("btn_AnzeigeModus")
         Assert.DoesNotContain("type=""radio""", b.Html)
         Assert.Contains(">X</td>", b.Html)
+        ' Back from the Melba view, the new profile can be saved again.
+        b.Sende("btn_AnzeigeModus")
+        Assert.Contains("name=""btnSpeichern""", b.Html)
     End Sub
 
     <Fact>
