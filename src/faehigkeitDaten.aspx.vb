@@ -295,12 +295,18 @@ Public Class faehigkeitDaten
     Private Sub btnDublizieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDublizieren.Click
         ' FID -1 and State osNewDupliziert tell faehigkeitSpeichern.aspx to store this as a copy.
         ' The current input goes into the copy.
-        faehigkeit.FID = -1
-        If eingabePruefen() Then
-            transferSeiteToFaehigkeit()
-            faehigkeit.State = clsBaseDbObject.ObjectState.osNewDupliziert
-            Response.Redirect("faehigkeitSpeichern.aspx")
-        End If
+        Try
+            If eingabePruefen() Then
+                transferSeiteToFaehigkeit()
+                faehigkeit.FID = -1
+                faehigkeit.State = clsBaseDbObject.ObjectState.osNewDupliziert
+                Response.Redirect("faehigkeitSpeichern.aspx")
+            End If
+        Catch MeltenorExc As clsMeltenorException
+            lblMeldung.Text = rm.getMeldung(MeltenorExc)
+        Catch exc As Exception
+            lblMeldung.Text = clsConverter.strToHTMLBR(exc.Message)
+        End Try
     End Sub
 
     Private Sub btnSpeichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSpeichern.Click
