@@ -402,8 +402,8 @@ Public Class firma
         Dim ok As Boolean = False
 
         Try
+            transferSeiteToFirma()
             If eingabePruefen() Then
-                transferSeiteToFirma()
                 Select Case t.State
                     Case clsBaseDbObject.ObjectState.osNotModified
                         ok = True
