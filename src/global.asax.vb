@@ -94,8 +94,8 @@ Public Class [Global]
             Dim dt As DataTable = CType(Application("Sessions"), DataTable)
             ' A session ID already in the table reuses its row, which avoids a duplicate primary
             ' key that Rows.Add would reject.
-            Dim r As DataRow = dt.Rows.Find(Session.SessionID)
             Application.Lock()
+            Dim r As DataRow = dt.Rows.Find(Session.SessionID)
             If IsNothing(r) Then
                 r = dt.NewRow
                 r("SessionID") = Session.SessionID
@@ -151,6 +151,7 @@ Public Class [Global]
                 If mailFrom <> "" And mailTo <> "" Then
                     mail = New MailMessage
                     myInnerException = ex.InnerException
+                    If IsNothing(myInnerException) Then myInnerException = ex
                     ' The inner exception is reported because ASP.NET wraps unhandled page errors
                     ' in an HttpUnhandledException.
                     messageBody = "Exception.Message: " & myInnerException.Message & vbNewLine & vbNewLine
@@ -208,17 +209,19 @@ Public Class [Global]
         If Not IsNothing(Application("Sessions")) Then
 
             dt = CType(Application("Sessions"), DataTable)
+            Application.Lock()
             r = dt.Rows.Find(Session.SessionID)
 
             If Not IsNothing(r) Then
-                Application.Lock()
                 dt.Rows.Remove(r)
-                Application.UnLock()
             End If
+            Application.UnLock()
         End If
 
         'Ordnerstruktur der Sitzung speichern
-        sm.Benutzer.DB.saveOrdner(sm.Ordnerverwaltung.Ordnerverwaltung.saveElements())
+        If Not IsNothing(sm.Benutzer) AndAlso Not IsNothing(sm.Ordnerverwaltung) AndAlso Not IsNothing(sm.Ordnerverwaltung.Ordnerverwaltung) Then
+            sm.Benutzer.DB.saveOrdner(sm.Ordnerverwaltung.Ordnerverwaltung.saveElements())
+        End If
     End Sub
 
     Sub Application_End(ByVal sender As Object, ByVal e As EventArgs)
