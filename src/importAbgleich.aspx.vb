@@ -74,7 +74,7 @@ Public Class importAbgleich
 
     Private Sub TabellenErweitern()
         Dim ds As DataSet = sm.Import.DataSetImport
-        If Not ds.Tables("Klienten") Is Nothing Then
+        If Not ds.Tables("Klienten") Is Nothing AndAlso Not ds.Tables("Klienten").Columns.Contains("IDDB") Then
             Dim dcIDDB As DataColumn
             dcIDDB = New DataColumn("IDDB", Type.GetType("System.Int32"))
             ds.Tables("Klienten").Columns.Add(dcIDDB)
@@ -82,7 +82,7 @@ Public Class importAbgleich
             dcimport = New DataColumn("import", Type.GetType("System.Int32"))
             ds.Tables("Klienten").Columns.Add(dcimport)
         End If
-        If Not ds.Tables("Firmen") Is Nothing Then
+        If Not ds.Tables("Firmen") Is Nothing AndAlso Not ds.Tables("Firmen").Columns.Contains("IDDB") Then
             Dim dchome As DataColumn
             dchome = New DataColumn("IDDB", Type.GetType("System.Int32"))
             ds.Tables("Firmen").Columns.Add(dchome)
@@ -90,17 +90,17 @@ Public Class importAbgleich
             dcimport = New DataColumn("import", Type.GetType("System.Int32"))
             ds.Tables("Firmen").Columns.Add(dcimport)
         End If
-        If Not ds.Tables("Anforderungen") Is Nothing Then
+        If Not ds.Tables("Anforderungen") Is Nothing AndAlso Not ds.Tables("Anforderungen").Columns.Contains("IDDB") Then
             Dim dchome As DataColumn
             dchome = New DataColumn("IDDB", Type.GetType("System.Int32"))
             ds.Tables("Anforderungen").Columns.Add(dchome)
         End If
-        If Not ds.Tables("Faehigkeiten") Is Nothing Then
+        If Not ds.Tables("Faehigkeiten") Is Nothing AndAlso Not ds.Tables("Faehigkeiten").Columns.Contains("IDDB") Then
             Dim dchome As DataColumn
             dchome = New DataColumn("IDDB", Type.GetType("System.Int32"))
             ds.Tables("Faehigkeiten").Columns.Add(dchome)
         End If
-        If Not ds.Tables("Vergleiche") Is Nothing Then
+        If Not ds.Tables("Vergleiche") Is Nothing AndAlso Not ds.Tables("Vergleiche").Columns.Contains("IDDB") Then
             Dim dchome As DataColumn
             dchome = New DataColumn("IDDB", Type.GetType("System.Int32"))
             ds.Tables("Vergleiche").Columns.Add(dchome)
@@ -138,17 +138,17 @@ Public Class importAbgleich
                         'neue Html-Zeile
                         drHTML = resultTable.NewRow
                         drImport("import") = 0 'nichtimportette Zael
-                        sIDImport = "G" & drImport("KID") 'ID für die Radiobuttongruppe
+                        sIDImport = "G" & HtmlText(clsConverter.dataToString(drImport("KID"))) 'ID für die Radiobuttongruppe
                         ' aus den Klienten die 2 Spalten zusammenfügen 
                         ' erste Spalte: Importdatei, zweite Spalte: Datenbank
                         'Importdatei
                         sInfo = "Hauptdiagnose: " & clsConverter.dataToString(drImport("Hauptdiagnose")) & vbNewLine
                         sInfo &= "ICD Diagnose: " & clsConverter.dataToString(drImport("ICD_Diagnose")) & vbNewLine
-                        sInfo &= "Erstellt von/am: " & clsConverter.dataToString(drImport("ErstelltVon")) & " " & String.Format("d")
+                        sInfo &= "Erstellt von/am: " & clsConverter.dataToString(drImport("ErstelltVon")) & " " & String.Format("{0:d}", drImport("ErstelltAm"))
                         rbOptionImport = "<input type='radio' name='" & sIDImport & "' "
-                        rbOptionImport &= "value='im:" & clsConverter.dataToString(drImport("KID")) & "' checked>"
-                        rbOptionImport &= "<span title='" & sInfo & "'>"
-                        rbOptionImport &= clsConverter.dataToString(drImport("Zuname")) & ", " & clsConverter.dataToString(drImport("Vorname")) & ", " & clsConverter.dataToString(drImport("Stand"))
+                        rbOptionImport &= "value='im:" & HtmlText(clsConverter.dataToString(drImport("KID"))) & "' checked>"
+                        rbOptionImport &= "<span title='" & HtmlText(sInfo) & "'>"
+                        rbOptionImport &= HtmlText(clsConverter.dataToString(drImport("Zuname")) & ", " & clsConverter.dataToString(drImport("Vorname")) & ", " & clsConverter.dataToString(drImport("Stand")))
                         rbOptionImport &= "</span>"
                         drHTML("import") = rbOptionImport
                         'Datenbank
@@ -156,11 +156,11 @@ Public Class importAbgleich
                         For Each klientDB In result.Values
                             sInfo = "Hauptdiagnose: " & klientDB.Hauptdiagnose & vbNewLine
                             sInfo &= "ICD Diagnose: " & klientDB.ICD_Diagnose & vbNewLine
-                            sInfo &= "Erstellt von/am: " & klientDB.ErstelltVon & " " & String.Format("d")
+                            sInfo &= "Erstellt von/am: " & klientDB.ErstelltVon & " " & String.Format("{0:d}", klientDB.ErstelltAm)
                             sInhalt &= "<input type='radio' name='" & sIDImport & "' "
-                            sInhalt &= "value='db:" & klientDB.KID.ToString & "' title='" & sInfo & "'>"
-                            sInhalt &= "<span title='" & sInfo & "'>"
-                            sInhalt &= klientDB.Anzeige
+                            sInhalt &= "value='db:" & klientDB.KID.ToString & "' title='" & HtmlText(sInfo) & "'>"
+                            sInhalt &= "<span title='" & HtmlText(sInfo) & "'>"
+                            sInhalt &= HtmlText(klientDB.Anzeige)
                             sInhalt &= "</span><br>"
                         Next
                         drHTML("Datenbank") = sInhalt
@@ -201,18 +201,18 @@ Public Class importAbgleich
                         drImport("import") = 0 'nichtimportette Zeile
                         'neue Html-Zeile
                         drHTML = resultTable.NewRow
-                        sIDImport = "G" & clsConverter.dataToString(drImport("FIID")) 'ID für die Radiobuttongruppe
+                        sIDImport = "G" & HtmlText(clsConverter.dataToString(drImport("FIID"))) 'ID für die Radiobuttongruppe
                         ' aus den Firmen die 2 Spalten zusammenfügen 
                         ' erste Spalte: Importdatei, zweite Spalte: Datenbank
                         'Importdatei
                         sInfo = "Ort: " & clsConverter.dataToString(drImport("Ort")) & vbNewLine
                         sInfo &= "Bemerkung: " & clsConverter.dataToString(drImport("Bemerkung")) & vbNewLine
-                        sInfo &= "Erstellt von/am: " & clsConverter.dataToString(drImport("ErstelltVon")) & " " & String.Format("d")
+                        sInfo &= "Erstellt von/am: " & clsConverter.dataToString(drImport("ErstelltVon")) & " " & String.Format("{0:d}", drImport("ErstelltAm"))
                         rbOptionImport = "<input type='radio' name='" & sIDImport & "' "
-                        rbOptionImport &= "value='im:" & clsConverter.dataToString(drImport("FIID")) & "' checked>"
-                        rbOptionImport &= "<span title='" & sInfo & "'>"
-                        rbOptionImport &= clsConverter.dataToString(drImport("FirmaAbteilung")) & ", "
-                        rbOptionImport &= clsConverter.dataToString(drImport("Stand"))
+                        rbOptionImport &= "value='im:" & HtmlText(clsConverter.dataToString(drImport("FIID"))) & "' checked>"
+                        rbOptionImport &= "<span title='" & HtmlText(sInfo) & "'>"
+                        rbOptionImport &= HtmlText(clsConverter.dataToString(drImport("FirmaAbteilung"))) & ", "
+                        rbOptionImport &= HtmlText(clsConverter.dataToString(drImport("Stand")))
                         rbOptionImport &= "</span>"
                         drHTML("import") = rbOptionImport
                         'Datenbank
@@ -220,11 +220,11 @@ Public Class importAbgleich
                         For Each firmA In result.Values
                             sInfo = "Ort: " & firmA.Ort & vbNewLine
                             sInfo &= "Bemerkung: " & firmA.Bemerkung & vbNewLine
-                            sInfo &= "Erstellt von/am: " & firmA.ErstelltVon & " " & String.Format("d")
+                            sInfo &= "Erstellt von/am: " & firmA.ErstelltVon & " " & String.Format("{0:d}", firmA.ErstelltAm)
                             sInhalt &= "<input type='radio' name='" & sIDImport & "' "
                             sInhalt &= "value='db:" & firmA.FIID.ToString & "'>"
-                            sInhalt &= "<span title='" & sInfo & "'>"
-                            sInhalt &= firmA.Anzeige
+                            sInhalt &= "<span title='" & HtmlText(sInfo) & "'>"
+                            sInhalt &= HtmlText(firmA.Anzeige)
                             sInhalt &= "</span><br>"
                         Next
                         drHTML("Datenbank") = sInhalt
@@ -235,6 +235,11 @@ Public Class importAbgleich
         End If
 
         Return resultTable
+    End Function
+
+    Private Function HtmlText(ByVal s As String) As String
+        If s Is Nothing Then Return ""
+        Return Server.HtmlEncode(s).Replace("'", "&#39;")
     End Function
 
     Private Sub dataGridKlientenFuellen()
@@ -376,6 +381,10 @@ Public Class importAbgleich
     End Sub
 
     Private Sub Uebernehmen()
+        If sm.Import.DataSetImport Is Nothing Then
+            sm.abbruchStack.seiteAbbrechen(Page)
+            Return
+        End If
         DatenSichernVonPost()
 
         Dim imbateam As String

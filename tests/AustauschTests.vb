@@ -107,6 +107,9 @@ Public Class AustauschTests
         Assert.True(bz.Adresse.AbsolutePath.EndsWith("importexport/importAbgleich.aspx"), bz.Html)
         Assert.Contains("value='db:" & kz.KID & "'", bz.Html)
         Assert.Contains("value='db:" & fz.FIID & "'", bz.Html)
+        ' Opened again, the page offers the same choice.
+        bz.Gehe("importAbgleich.aspx")
+        Assert.Contains("value='db:" & kz.KID & "'", bz.Html)
         ' The client is kept as stored, the company is taken from the file (the checked default).
         bz.Sende("btnUebernehmen", Felder("G" & k.KID, "db:" & kz.KID))
         Assert.Contains("Der Import war erfolgreich.", bz.Html)
