@@ -377,7 +377,7 @@ Public Class klient
 
     Private Sub btnNeueFaehigkeit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNeueFaehigkeit.Click
         'zuerst speichern!!!!!
-        KlientSpeichern()
+        If v.RechtSchreiben AndAlso Not KlientSpeichern() Then Exit Sub
         sm.FaehigkeitenListe.SelectedItem = New Profile.clsFaehigkeit(sm.KlientenListe.SelectedItem)
         'taetigkeitennamen (merkmalsliste) auch besorgen
         sm.MerkmalListe.Liste = sm.Benutzer.DB.getLMerkmale(sm.FaehigkeitenListe.SelectedItem)
