@@ -97,10 +97,14 @@ Public Class login
             ' Without a usable header liSpache stays Nothing, which compares equal to "", so the
             ' server culture is kept.
             If liSpache <> "" Then
-                System.Threading.Thread.CurrentThread.CurrentCulture = _
-                  System.Globalization.CultureInfo.CreateSpecificCulture(liSpache)
-                System.Threading.Thread.CurrentThread.CurrentUICulture = _
-                  System.Threading.Thread.CurrentThread.CurrentCulture
+                Try
+                    System.Threading.Thread.CurrentThread.CurrentCulture = _
+                      System.Globalization.CultureInfo.CreateSpecificCulture(liSpache)
+                    System.Threading.Thread.CurrentThread.CurrentUICulture = _
+                      System.Threading.Thread.CurrentThread.CurrentCulture
+                Catch ex As ArgumentException
+                    ' An unknown culture name keeps the server culture.
+                End Try
             End If
 
             am = New clsApplicationMan(Application)
