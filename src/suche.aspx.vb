@@ -18,6 +18,10 @@ Partial Public Class suche
     ''' instance starts each request with False.
     ''' </summary>
     Private KriterienFehler As Boolean = False
+    ''' <summary>
+    ''' Set by kriterienSpeichern when saving the criteria to the database failed.
+    ''' </summary>
+    Private SpeichernFehler As Boolean = False
 
 #Region " Vom Web Form Designer generierter Code "
 
@@ -61,16 +65,15 @@ Partial Public Class suche
     End Sub
 
     ''' <summary>
-    ''' View state is kept in Session under one fixed key rather than in the page. Every page of the
-    ''' session that uses this key reads and writes the same slot, and a postback loads whatever was
-    ''' saved last.
+    ''' View state is kept in Session rather than in the page, under a key of this page's own, so a
+    ''' postback never loads what another page saved.
     ''' </summary>
     Protected Overrides Function LoadPageStateFromPersistenceMedium() As Object
-        Return CType(Session("ViewState"), Object)
+        Return CType(Session("ViewState" & Request.Path), Object)
     End Function
 
     Protected Overrides Sub SavePageStateToPersistenceMedium(ByVal viewState As Object)
-        Session("ViewState") = viewState
+        Session("ViewState" & Request.Path) = viewState
 
         ' avoid error "A potentially dangerous Request.Form value was detected."
         RegisterHiddenField("__VIEWSTATE", "")
@@ -335,8 +338,10 @@ Partial Public Class suche
             sm.Benutzer.DB.save(sm.SucheMan.LaufendeSuche)
             lblMeldung.Text = "Kriterien wurden gespeichert"
         Catch ex As clsMeltenorException
+            SpeichernFehler = True
             lblMeldung.Text = rm.getMeldung(ex)
         Catch ex As Exception
+            SpeichernFehler = True
             lblMeldung.Text = clsConverter.strToHTMLBR(ex.Message)
         Finally
             lblMeldung.Visible = True
@@ -476,6 +481,7 @@ Partial Public Class suche
 
         'Alte Kriterien abspeichern
         kriterienSpeichern()
+        If SpeichernFehler Then Exit Sub
 
         Try
             'fuer jedes Ergebnis wird der Status aus der DB gelesen
