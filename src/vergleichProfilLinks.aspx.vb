@@ -474,12 +474,12 @@ Public Class vergleichProfilLinks
         Dim laFirmaID As Long
         Dim lastandAnf As Date
         If seite = clsSLVergleiche.SeiteTyp.stRechts Then
-            ' Starting at -1 means no row matches when no left profile carries exactly the flag
-            ' value flSelectLinks. If several do, the last one found wins.
+            ' Starting at -1 means no row matches when no left profile carries the flag
+            ' flSelectLinks. If several do, the last one found wins.
             laid = -1 'keine 0-id zulassen
             'Liste Ausblenden(nur aktuell ausgewähtes Links profil)
             For Each lAnforderung In sm.VergleichListe.ProfileLinks.Liste.Values
-                If lAnforderung.Flags = DbObjectFlags.flSelectLinks Then
+                If lAnforderung(DbObjectFlags.flSelectLinks) Then
                     laid = lAnforderung.ID
                     lastandAnf = lAnforderung.Stand
                 End If
