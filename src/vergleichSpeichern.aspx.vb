@@ -29,10 +29,11 @@ Public Class vergleichSpeichern
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Page_Load has no postback check, so speichern also runs again when either button posts
-        ' back.
+        ' speichern runs only on the first request, not when either button posts back.
         sm.validateMe(Me)
-        speichern()
+        If Not IsPostBack Then
+            speichern()
+        End If
 
     End Sub
     Private Sub speichern()
