@@ -170,6 +170,7 @@ Public Class vergleichLoeschen
                     lblMeldung.Text = rm.getMeldung(ex)
                     Exit Do
                 Catch ex As Exception
+                    b = False
                     lblMeldung.Text = clsConverter.strToHTMLBR(ex.Message)
                     Exit Do
                 End Try
@@ -177,7 +178,7 @@ Public Class vergleichLoeschen
             i = i + 1
         Loop Until i >= sm.VergleichListe.Liste.Count
 
-        ' b is false when nothing was deleted or a clsMeltenorException stopped the loop. In that case
+        ' b is false when nothing was deleted or an exception stopped the loop. In that case
         ' the table is replaced to show the entries that remain.
         If b Then
             pnlLoeschen.Visible = False
