@@ -176,7 +176,11 @@ Public MustInherit Class waiGrid
 
                     ' Without DataNavigateUrlField the text is written with no anchor.
                     If Link.DataNavigateUrlField <> "" Then
-                        strLink = String.Format(Link.DataNavigateUrlFormatString, Aktuell(Link.DataNavigateUrlField))
+                        If Link.DataNavigateUrlFormatString <> "" Then
+                            strLink = String.Format(Link.DataNavigateUrlFormatString, Aktuell(Link.DataNavigateUrlField))
+                        Else
+                            strLink = clsConverter.dataToString(clsConverter.nz(Aktuell(Link.DataNavigateUrlField), ""))
+                        End If
                         writer.WriteBeginTag("A")
                         ' Passing True makes the writer encode the attribute value.
                         writer.WriteAttribute("href", strLink, True)
