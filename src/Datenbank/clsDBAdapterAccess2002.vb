@@ -603,6 +603,7 @@ Partial Public Class clsDBAdapterAccess2002
 			Return RV
 		Catch ex As Exception
 			Trans.Rollback()
+			Throw
 		Finally
 			Dispose()
 		End Try
@@ -1961,7 +1962,7 @@ Partial Public Class clsDBAdapterAccess2002
 				End If
 			Else
 				Select Case recht
-					Case ObjektRecht.orLESEN
+					Case Is <> ObjektRecht.orBESITZER
 						S = "select * from VergleicheVSel as v where v.BID=" & CStr(Benutzer.BID)
 					Case ObjektRecht.orBESITZER
 						S = "select * from VergleicheVOwner as v where v.BID=" & CStr(Benutzer.BID)
@@ -2197,6 +2198,7 @@ Partial Public Class clsDBAdapterAccess2002
 
 			da.Fill(DT)
 
+			If DT.Rows.Count = 0 Then Return Nothing
 			Return DT.Rows(0).Item(0)
 		Finally
 			Dispose()
@@ -2255,6 +2257,7 @@ Partial Public Class clsDBAdapterAccess2002
 		Next
 
 		da.Update(myDs, Tabelle)
+		Return True
 	End Function
 	''' <summary>
 	''' Fügt ein Merkmal wertemäßig in die Datenbank ein
@@ -2335,6 +2338,7 @@ Partial Public Class clsDBAdapterAccess2002
 
 			Trans.Commit()
 			profil.State = clsBaseDbObject.ObjectState.osNotModified
+			Return True
 		Catch ex As Exception
 			profil.ID = ORid
 			Trans.Rollback()
@@ -2407,6 +2411,7 @@ Partial Public Class clsDBAdapterAccess2002
 			ORid = ProfilBesitzer.ID
 			ProfilBesitzer.ID = rid
 			ProfilBesitzer.State = clsBaseDbObject.ObjectState.osNotModified
+			Return True
 		Catch ex As Exception
 			ProfilBesitzer.ID = ORid
 			Trans.Rollback()

@@ -374,6 +374,7 @@ Namespace Datenbank
                 WertTable = New DataTable
                 dataAdapter.Fill(WertTable)
 
+                If WertTable.Rows.Count = 0 Then Return Nothing
                 Return WertTable.Rows(0).Item(0)
             Finally
                 dispose()

@@ -314,7 +314,7 @@ Partial Public Class clsDBAdapterOracle8
     Public Overrides Sub getSuchKriterien(ByVal S As nornetia.ObjektSuche.clsSuche)
         Try
             Dim DR As DataRow
-            Dim DT As DataTable = Me.getTable("SELECT Suchkriterien FROM meltenor.SucheVSel WHERE Bereich=" & S.Typ)
+            Dim DT As DataTable = Me.getTable("SELECT Suchkriterien FROM meltenor.SucheVSel WHERE BID=" & Benutzer.BID & " AND Bereich=" & S.Typ)
             ' With zero or several rows, S is left as it was.
             If DT.Rows.Count <> 1 Then Exit Sub
             DR = DT.Rows.Item(0)
@@ -337,7 +337,7 @@ Partial Public Class clsDBAdapterOracle8
         Dim lselect As String
         Try
             startTransaction()
-            lselect = "SELECT BID,Bereich, Suchkriterien FROM meltenor.SucheVSel WHERE Bereich=" & S.Typ
+            lselect = "SELECT BID,Bereich, Suchkriterien FROM meltenor.SucheVSel WHERE BID=" & Benutzer.BID & " AND Bereich=" & S.Typ
             DA.SelectCommand = getCommandTrans(lselect)
             Dim lcmd As OracleCommand = getProcedureTrans("pkg_suche.proc_save_suche")
             With lcmd.Parameters

@@ -372,6 +372,7 @@ Namespace Datenbank
             'Neue Merkmale hinzufügen ist ein completete neues Profile speichern
 
             save_XMWerte(Profil, LMerkmale)
+            Return True
 
         End Function
 
@@ -383,12 +384,14 @@ Namespace Datenbank
 
             'Profildetails erzeugen und speichern
             save_Profil(profil, LMerkmale)
+            Return True
 
         End Function
 
         Public Overrides Function add(ByVal ProfilBesitzer As Profile.clsProfilBesitzer) As Boolean
             'Neuer Besitzer eintragen
             save_Profilbesitzer(ProfilBesitzer)
+            Return True
 
         End Function
 
