@@ -105,9 +105,12 @@ Public Class anforderungMerkmale
 
         Select Case anf.State
 
-            ' A profile that was never saved cannot be deleted. Save and rights buttons keep their
-            ' markup defaults here.
+            ' A profile that was never saved cannot be deleted. The save buttons are shown again
+            ' here, so a previous Melba view does not leave them hidden; the rights button keeps
+            ' its markup default.
             Case clsBaseDbObject.ObjectState.osNew, clsBaseDbObject.ObjectState.osNewModified 'neue Anforderung
+                Me.btnSpeichern.Visible = True
+                Me.btnSpeichern_2.Visible = True
                 Me.btnLoeschen.Visible = False
                 Me.btnLoeschen_2.Visible = False
 
