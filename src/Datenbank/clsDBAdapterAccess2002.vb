@@ -156,8 +156,8 @@ Partial Public Class clsDBAdapterAccess2002
 	Protected Overrides Function open() As Boolean
 		Dim erg As Boolean = False
 
-		If j.State <> ConnectionState.Open Then
-			j.Open()
+		If _Verbindung.State <> ConnectionState.Open Then
+			_Verbindung.Open()
 		End If
 		erg = True
 
@@ -2974,7 +2974,7 @@ Partial Public Class clsDBAdapterAccess2002
 	''' </remarks>
 	Public Overrides Function clone() As clsDbAdapter
 		Dim myType As New clsDBAdapterAccess2002("", "")
-		myType.j.ConnectionString = Me.j.ConnectionString
+		myType._Verbindung.ConnectionString = Me._Verbindung.ConnectionString
 		myType.Benutzer = Me.Benutzer
 
 		Return myType
@@ -2992,7 +2992,7 @@ Partial Public Class clsDBAdapterAccess2002
 
 		Me.createDBWarteItem()
 
-		Me.j.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
+		Me._Verbindung.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
 		  "Data Source=" & aAccessPfad & ";" & _
 		  "User ID=Admin;" & _
 							"Mode=Share Deny None;" & _
@@ -3002,7 +3002,7 @@ Partial Public Class clsDBAdapterAccess2002
 	Public Sub New(ByVal aAccessPfad As String)
 		MyBase.New()
 		Me.AccessPfad = aAccessPfad
-		Me.j.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
+		Me._Verbindung.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
 			"Data Source=" & aAccessPfad & ";" & _
 			"User ID=Admin;"
 		createDBWarteItem()

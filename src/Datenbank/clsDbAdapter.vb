@@ -22,17 +22,17 @@ Namespace Datenbank
         Public Sub New()
             ' zum initialisieren wird eine Verbindung benötigt
             ' erst mit open wird die Datenbankverbindung zugewiesen.
-            j = New OleDbConnection
+            _Verbindung = New OleDbConnection
         End Sub
 
 #End Region
 
 #Region "Member"
         ' verbindung zur Datenbank
-        Protected j As OleDbConnection
+        Protected _Verbindung As OleDbConnection
 
         ' Transaktion zur DB-Verbindung
-        Protected k As OleDbTransaction
+        Protected _Transaktion As OleDbTransaction
 
         Private _Benutzer As clsBenutzer
 
@@ -77,32 +77,32 @@ Namespace Datenbank
         ''' rollback.
         ''' </remarks>
         Private Sub close()
-            ' State 0 is ConnectionState.Closed, so the connection is closed from any other state.
             ' Every exception in here is caught and dropped, so close never reports a failure to
             ' Dispose.
             Try
                 ' The commit only runs while the transaction still reports a connection. Once the
-                ' commit returns, k is cleared, so the next Trans access begins a new transaction.
-                If Not k Is Nothing Then
-                    If Not k.Connection Is Nothing Then
-                        k.Commit()
+                ' commit returns, _Transaktion is cleared, so the next Trans access begins a new
+                ' transaction.
+                If Not _Transaktion Is Nothing Then
+                    If Not _Transaktion.Connection Is Nothing Then
+                        _Transaktion.Commit()
                     End If
-                    k = Nothing
+                    _Transaktion = Nothing
                 End If
 
-                If j.State <> 0 Then
+                If _Verbindung.State <> ConnectionState.Closed Then
 
-                    j.Close()
+                    _Verbindung.Close()
                 End If
             Catch ex As Exception
             End Try
         End Sub
 
         ''' <summary>
-        ''' Conn runs open first. The new transaction replaces whatever k held.
+        ''' Conn runs open first. The new transaction replaces whatever _Transaktion held.
         ''' </summary>
         Public Overridable Sub startTransaction()
-            k = Conn.BeginTransaction
+            _Transaktion = Conn.BeginTransaction
 
         End Sub
         ''' <summary>
@@ -123,25 +123,26 @@ Namespace Datenbank
         End Sub
 
         ''' <summary>
-        ''' Every access runs open before handing out j. The Boolean result of open is not passed on
-        ''' here.
+        ''' Every access runs open before handing out _Verbindung. The Boolean result of open is not
+        ''' passed on here.
         ''' </summary>
         Protected Overridable ReadOnly Property Conn() As OleDbConnection
             Get
                 open()
-                Return j
+                Return _Verbindung
             End Get
         End Property
 
         ''' <summary>
-        ''' Begins a transaction on first access and hands out the same one until close clears k.
+        ''' Begins a transaction on first access and hands out the same one until close clears
+        ''' _Transaktion.
         ''' </summary>
         Public Overridable ReadOnly Property Trans() As OleDbTransaction
             Get
-                If k Is Nothing Then
-                    k = Conn.BeginTransaction
+                If _Transaktion Is Nothing Then
+                    _Transaktion = Conn.BeginTransaction
                 End If
-                Return k
+                Return _Transaktion
             End Get
 
         End Property
@@ -1299,7 +1300,7 @@ Namespace Datenbank
         ''' ist. </remarks>
         Public Overridable Sub Dispose() Implements System.IDisposable.Dispose
             ' close checks the connection state itself, so Dispose may be called more than once.
-            If Not IsNothing(j) Then
+            If Not IsNothing(_Verbindung) Then
                 close()
             End If
 
