@@ -71,17 +71,17 @@ Partial Public Class clsDBAdapterAccess2002
 		MyBase.Dispose()
 	End Sub
 	Private Sub deleteDBWarteItem()
-		Dim Orna As Boolean = False
+		Dim AppVorhanden As Boolean = False
 		If IsNothing(DBWarteSchlange) Then Exit Sub
 		If IsNothing(DBWarteItem) Then Exit Sub
 
 		If Not IsNothing(Benutzer) Then
 			If Not IsNothing(Benutzer.App) Then
-				Orna = True
+				AppVorhanden = True
 			End If
 		End If
 
-		If Orna Then
+		If AppVorhanden Then
 			Try
 				Benutzer.App.Lock()
 				DBWarteSchlange.Remove(DBWarteItem)
