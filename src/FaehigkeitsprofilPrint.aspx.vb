@@ -92,8 +92,8 @@ Partial Public Class faehigkeitDrucken
 
         ' The list lives in the session and its current Bogen is switched for each sheet, so the
         ' caller's sheet is saved here and restored at the end.
-        Dim ike As nornetia.Merkmale.clsLMerkmale.BogenId
-        ike = sm.MerkmalListe.Liste.Bogen
+        Dim alteBogenId As nornetia.Merkmale.clsLMerkmale.BogenId
+        alteBogenId = sm.MerkmalListe.Liste.Bogen
         sm.MerkmalListe.Liste.Bogen = clsLMerkmale.BogenId.biHaupt
         pnlHauptBogen.Visible = ucHauptBogen.go(clsProfil.ProfilTyp.ptFaehigkeit, sm.FaehigkeitenListe.AnzeigeModus)
         ' Detail sheets and remarks appear only in normal display mode; otherwise only the main
@@ -115,7 +115,7 @@ Partial Public Class faehigkeitDrucken
             pnlMeltenorBogens.Visible = False
             Lan__DHauptmerkmale.Visible = False
         End If
-        sm.MerkmalListe.Liste.Bogen = ike
+        sm.MerkmalListe.Liste.Bogen = alteBogenId
 
 
     End Sub

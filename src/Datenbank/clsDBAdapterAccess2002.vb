@@ -2117,7 +2117,7 @@ Partial Public Class clsDBAdapterAccess2002
 	Public Overrides Function getLMerkmale(ByVal Profil As clsProfil) As clsLMerkmale
 		Dim DTWerte As DataTable
 		Dim DTMerkmale As New DataTable
-		Dim WatDV As DataView, Sql As String
+		Dim WerteDV As DataView, Sql As String
 
 
 		Dim WerteAusDB As Boolean = True
@@ -2155,7 +2155,7 @@ Partial Public Class clsDBAdapterAccess2002
 				DTWerte = New DataTable
 				da.Fill(DTWerte)
 				DTWerte.DefaultView.Sort = "MID"
-				WatDV = DTWerte.DefaultView
+				WerteDV = DTWerte.DefaultView
 			End If
 
 			Sql = "select * from Merkmale"
@@ -2166,7 +2166,7 @@ Partial Public Class clsDBAdapterAccess2002
 			DTMerkmale.DefaultView.Sort = "VaterMID"
 
 			Return Me.getLMerkmale(Profil, _
-			  Me.getLMerkmaleTemplate(Profil, Nothing, DTMerkmale.DefaultView), WatDV)
+			  Me.getLMerkmaleTemplate(Profil, Nothing, DTMerkmale.DefaultView), WerteDV)
 		Finally
 			Dispose()
 		End Try

@@ -37,32 +37,32 @@ Partial Public Class clsDBAdapterSQL2000
 
         Dim DA As New SqlDataAdapter
         Dim BO As clsBaseDbObject
-        Dim foo As Integer
-        Dim fooObjektIDs As String
+        Dim anzahl As Integer
+        Dim ObjektIDs As String
 
-        foo = 0
-        fooObjektIDs = ""
+        anzahl = 0
+        ObjektIDs = ""
 
         Try
 
             For Each BO In liste.Values
 
                 If BO(DbObjectFlags.flSelect) Then
-                    foo += 1
+                    anzahl += 1
                     ' A comma goes only between IDs, never in front of the first. Three selected
                     ' objects give "3,7,12".
-                    If fooObjektIDs <> "" Then fooObjektIDs = fooObjektIDs & ","
-                    fooObjektIDs = fooObjektIDs & (BO.ID).ToString
+                    If ObjektIDs <> "" Then ObjektIDs = ObjektIDs & ","
+                    ObjektIDs = ObjektIDs & (BO.ID).ToString
                 End If
 
-                ' Checked after every object, selected or not. foo is reset right after the query,
+                ' Checked after every object, selected or not. anzahl is reset right after the query,
                 ' so a batch never grows beyond maxIN.
-                If foo = maxIN Then
+                If anzahl = maxIN Then
 
-                    DA.SelectCommand = New SqlCommand((String.Format(sql, Benutzer.BID, fooObjektIDs)), Conn)
+                    DA.SelectCommand = New SqlCommand((String.Format(sql, Benutzer.BID, ObjektIDs)), Conn)
                     DA.Fill(DS, TabellenName)
-                    foo = 0
-                    fooObjektIDs = ""
+                    anzahl = 0
+                    ObjektIDs = ""
 
                 End If
 
@@ -70,9 +70,9 @@ Partial Public Class clsDBAdapterSQL2000
 
             ' Sends the last, incomplete batch. It is skipped when the count was an exact multiple
             ' of maxIN, because that batch already went out inside the loop.
-            If foo > 0 Then
+            If anzahl > 0 Then
 
-                DA.SelectCommand = New SqlCommand((String.Format(sql, Benutzer.BID, fooObjektIDs)), Conn)
+                DA.SelectCommand = New SqlCommand((String.Format(sql, Benutzer.BID, ObjektIDs)), Conn)
                 DA.Fill(DS, TabellenName)
 
             End If

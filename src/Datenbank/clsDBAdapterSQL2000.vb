@@ -173,12 +173,12 @@ Namespace Datenbank
         Protected Overloads Overrides Function getID(ByVal id As String) As Integer
             ' The command is not enlisted in Trans, so it can only run while no transaction is
             ' pending on the connection. The new ID comes back as the procedure's return value.
-            Dim getDISCipsingID As New SqlClient.SqlCommand("create" & id, Conn)
-            getDISCipsingID.CommandType = CommandType.StoredProcedure
-            getDISCipsingID.Parameters.Add(New SqlClient.SqlParameter("@RETURN_VALUE", NUMBER))
-            getDISCipsingID.Parameters("@RETURN_VALUE").Direction = ParameterDirection.ReturnValue
-            getDISCipsingID.ExecuteNonQuery()
-            Return CType(getDISCipsingID.Parameters("@RETURN_VALUE").Value, Integer)
+            Dim cmdID As New SqlClient.SqlCommand("create" & id, Conn)
+            cmdID.CommandType = CommandType.StoredProcedure
+            cmdID.Parameters.Add(New SqlClient.SqlParameter("@RETURN_VALUE", NUMBER))
+            cmdID.Parameters("@RETURN_VALUE").Direction = ParameterDirection.ReturnValue
+            cmdID.ExecuteNonQuery()
+            Return CType(cmdID.Parameters("@RETURN_VALUE").Value, Integer)
         End Function
 
         Protected Overloads Overrides Function getTypFromRID_T(ByVal rid As Integer) As meltenorObjektTyp
@@ -458,7 +458,7 @@ Namespace Datenbank
         End Sub
 
         Private Sub setzteAbhaengigkeiten_T(ByVal rid As Integer, ByVal rv As clsRechteverwaltung)
-            Dim nie As Integer
+            Dim i As Integer
             Dim rva As clsRechteverwaltung
             ' Indices 1 to 4 are used; index 0 stays unused.
             Dim abhID(4) As Integer
@@ -472,14 +472,14 @@ Namespace Datenbank
 
             Call getAbhaengigeIDs_T(abhID, rid, ot)
 
-            For nie = 1 To 4
-                If Not abhID(nie) = -1 Then
+            For i = 1 To 4
+                If Not abhID(i) = -1 Then
                     ' Dependents the current user does not own are skipped without an error,
                     ' unlike the top-level object, where the missing owner right throws.
-                    If clsBaseDbObject.isBesitzer(getRecht_T(abhID(nie), Benutzer.BID)) Then
-                        rva = getRechtverwaltung_T(Benutzer.BID, abhID(nie), "")
+                    If clsBaseDbObject.isBesitzer(getRecht_T(abhID(i), Benutzer.BID)) Then
+                        rva = getRechtverwaltung_T(Benutzer.BID, abhID(i), "")
                         setzeRechteInAbhaengigkeit_T(rv, rva)
-                        Call saveRechtverwaltungRID_T(abhID(nie), rva)
+                        Call saveRechtverwaltungRID_T(abhID(i), rva)
                     End If
                 End If
             Next
@@ -487,11 +487,11 @@ Namespace Datenbank
 
         Private Sub getAbhaengigeIDs_T(ByVal id() As Integer, ByVal rid As Integer, ByVal ot As meltenorObjektTyp)
             Dim cmd As SqlClient.SqlCommand
-            Dim nie As Integer
+            Dim i As Integer
 
             ' Slots the procedure does not fill keep -1, which means no dependent. The array is
             ' filled in place, so the caller sees the values.
-            For nie = 1 To 4 : id(nie) = -1 : Next
+            For i = 1 To 4 : id(i) = -1 : Next
 
             cmd = New SqlClient.SqlCommand("get_Abhaengige_IDs", Conn, Trans)
             cmd.CommandType = CommandType.StoredProcedure
