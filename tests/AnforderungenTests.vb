@@ -1,7 +1,7 @@
 Imports nornetia.Profile
 
 ''' <summary>
-''' Requirement profiles (job 9): create, rate, save, list, duplicate into another company, print,
+''' Requirement profiles: create, rate, save, list, duplicate into another company, print,
 ''' delete through the running site, then the rules the save rests on.
 ''' </summary>
 Public Class AnforderungenTests

@@ -1,7 +1,7 @@
 Imports nornetia.Profile
 
 ''' <summary>
-''' Companies and clients (jobs 8 and 10) through the running site, and the rules of their pages:
+''' Companies and clients through the running site, and the rules of their pages:
 ''' required fields, the Stand date, the client's GdB range, read-only objects.
 ''' </summary>
 Public Class FirmenKlientenTests

@@ -1,4 +1,4 @@
-''' <summary>Start page and login page (jobs 1 and 2 as far as they need no database).</summary>
+''' <summary>Start page and login page, as far as they need no database.</summary>
 Public Class LoginTests
 
     <Fact>

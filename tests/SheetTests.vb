@@ -4,7 +4,7 @@ Imports nornetia.Merkmale
 Imports nornetia.Profile
 
 ''' <summary>
-''' Ability profiles and the feature sheet (jobs 11, 12, 13): through the running site, then the
+''' Ability profiles and the feature sheet: through the running site, then the
 ''' rules of the features in process.
 ''' </summary>
 Public Class SheetTests

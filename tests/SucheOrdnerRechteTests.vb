@@ -6,7 +6,7 @@ Imports nornetia.ObjektSuche
 Imports nornetia.Profile
 
 ''' <summary>
-''' Search (job 16), personal folders (17) and rights (18): one test per job through the running
+''' Search, personal folders and rights: one test per job through the running
 ''' site, then the search rules in process (criteria entered as the search form posts them, the
 ''' WhereClause they build run through the adapter).
 ''' </summary>

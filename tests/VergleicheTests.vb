@@ -2,7 +2,7 @@ Imports nornetia.Merkmale
 Imports nornetia.Profile
 
 ''' <summary>
-''' Comparisons (jobs 14 and 15) through the running site, then the comparison rules in process:
+''' Comparisons through the running site, then the comparison rules in process:
 ''' differences per feature, the counts over and under, details, the min and max variants and the
 ''' link state of a compared profile. The profiles are stored through the adapter.
 ''' </summary>
