@@ -69,7 +69,7 @@ Partial Public Class suche
     ''' postback never loads what another page saved.
     ''' </summary>
     Protected Overrides Function LoadPageStateFromPersistenceMedium() As Object
-        Return CType(Session("ViewState" & Request.Path), Object)
+        Return Session("ViewState" & Request.Path)
     End Function
 
     Protected Overrides Sub SavePageStateToPersistenceMedium(ByVal viewState As Object)
