@@ -253,20 +253,11 @@ Public Class export : Inherits clsMeltenorPage
             ' table order.
             RowInt = RowInt - 1
             row.Item("BID") = RowInt
-            row.Item("HTML") = "<input tabindex='" & 100 - RowInt & "'type='text' class='cbtn' maxlength='100' name='" & RowInt.ToString & "' value='" & Me.attributWert(Hilfsklassen.clsConverter.dataToString(row.Item("BenutzerID"))) & "' />"
+            row.Item("HTML") = "<input tabindex='" & 100 - RowInt & "'type='text' class='cbtn' maxlength='100' name='" & RowInt.ToString & "' value='" & attributWert(Hilfsklassen.clsConverter.dataToString(row.Item("BenutzerID"))) & "' />"
             row.Item("HTMLDelete") = "<input id='btnLoeschen_" & RowInt.ToString & "' type='submit' name='D" & RowInt.ToString & "' value='" & rm.getMeldung("MbtnLoeschen") & "' />"
         Next
 
     End Sub
-
-    Private Function attributWert(ByVal wert As String) As String
-        If wert Is Nothing Then
-            Return ""
-        End If
-        ' The input values are written inside single quotes, so the apostrophe is encoded along
-        ' with the HtmlEncode output.
-        Return Server.HtmlEncode(wert).Replace("'", "&#39;")
-    End Function
 
     Private Sub TabelleErweitern()
         Dim lastRowEmpty As Boolean

@@ -138,7 +138,7 @@ Public Class importAbgleich
                         'neue Html-Zeile
                         drHTML = resultTable.NewRow
                         drImport("import") = 0 'nichtimportette Zael
-                        sIDImport = "G" & HtmlText(clsConverter.dataToString(drImport("KID"))) 'ID für die Radiobuttongruppe
+                        sIDImport = "G" & attributWert(clsConverter.dataToString(drImport("KID"))) 'ID für die Radiobuttongruppe
                         ' aus den Klienten die 2 Spalten zusammenfügen 
                         ' erste Spalte: Importdatei, zweite Spalte: Datenbank
                         'Importdatei
@@ -146,9 +146,9 @@ Public Class importAbgleich
                         sInfo &= "ICD Diagnose: " & clsConverter.dataToString(drImport("ICD_Diagnose")) & vbNewLine
                         sInfo &= "Erstellt von/am: " & clsConverter.dataToString(drImport("ErstelltVon")) & " " & String.Format("{0:d}", drImport("ErstelltAm"))
                         rbOptionImport = "<input type='radio' name='" & sIDImport & "' "
-                        rbOptionImport &= "value='im:" & HtmlText(clsConverter.dataToString(drImport("KID"))) & "' checked>"
-                        rbOptionImport &= "<span title='" & HtmlText(sInfo) & "'>"
-                        rbOptionImport &= HtmlText(clsConverter.dataToString(drImport("Zuname")) & ", " & clsConverter.dataToString(drImport("Vorname")) & ", " & clsConverter.dataToString(drImport("Stand")))
+                        rbOptionImport &= "value='im:" & attributWert(clsConverter.dataToString(drImport("KID"))) & "' checked>"
+                        rbOptionImport &= "<span title='" & attributWert(sInfo) & "'>"
+                        rbOptionImport &= attributWert(clsConverter.dataToString(drImport("Zuname")) & ", " & clsConverter.dataToString(drImport("Vorname")) & ", " & clsConverter.dataToString(drImport("Stand")))
                         rbOptionImport &= "</span>"
                         drHTML("import") = rbOptionImport
                         'Datenbank
@@ -158,9 +158,9 @@ Public Class importAbgleich
                             sInfo &= "ICD Diagnose: " & klientDB.ICD_Diagnose & vbNewLine
                             sInfo &= "Erstellt von/am: " & klientDB.ErstelltVon & " " & String.Format("{0:d}", klientDB.ErstelltAm)
                             sInhalt &= "<input type='radio' name='" & sIDImport & "' "
-                            sInhalt &= "value='db:" & klientDB.KID.ToString & "' title='" & HtmlText(sInfo) & "'>"
-                            sInhalt &= "<span title='" & HtmlText(sInfo) & "'>"
-                            sInhalt &= HtmlText(klientDB.Anzeige)
+                            sInhalt &= "value='db:" & klientDB.KID.ToString & "' title='" & attributWert(sInfo) & "'>"
+                            sInhalt &= "<span title='" & attributWert(sInfo) & "'>"
+                            sInhalt &= attributWert(klientDB.Anzeige)
                             sInhalt &= "</span><br>"
                         Next
                         drHTML("Datenbank") = sInhalt
@@ -201,7 +201,7 @@ Public Class importAbgleich
                         drImport("import") = 0 'nichtimportette Zeile
                         'neue Html-Zeile
                         drHTML = resultTable.NewRow
-                        sIDImport = "G" & HtmlText(clsConverter.dataToString(drImport("FIID"))) 'ID für die Radiobuttongruppe
+                        sIDImport = "G" & attributWert(clsConverter.dataToString(drImport("FIID"))) 'ID für die Radiobuttongruppe
                         ' aus den Firmen die 2 Spalten zusammenfügen 
                         ' erste Spalte: Importdatei, zweite Spalte: Datenbank
                         'Importdatei
@@ -209,10 +209,10 @@ Public Class importAbgleich
                         sInfo &= "Bemerkung: " & clsConverter.dataToString(drImport("Bemerkung")) & vbNewLine
                         sInfo &= "Erstellt von/am: " & clsConverter.dataToString(drImport("ErstelltVon")) & " " & String.Format("{0:d}", drImport("ErstelltAm"))
                         rbOptionImport = "<input type='radio' name='" & sIDImport & "' "
-                        rbOptionImport &= "value='im:" & HtmlText(clsConverter.dataToString(drImport("FIID"))) & "' checked>"
-                        rbOptionImport &= "<span title='" & HtmlText(sInfo) & "'>"
-                        rbOptionImport &= HtmlText(clsConverter.dataToString(drImport("FirmaAbteilung"))) & ", "
-                        rbOptionImport &= HtmlText(clsConverter.dataToString(drImport("Stand")))
+                        rbOptionImport &= "value='im:" & attributWert(clsConverter.dataToString(drImport("FIID"))) & "' checked>"
+                        rbOptionImport &= "<span title='" & attributWert(sInfo) & "'>"
+                        rbOptionImport &= attributWert(clsConverter.dataToString(drImport("FirmaAbteilung"))) & ", "
+                        rbOptionImport &= attributWert(clsConverter.dataToString(drImport("Stand")))
                         rbOptionImport &= "</span>"
                         drHTML("import") = rbOptionImport
                         'Datenbank
@@ -223,8 +223,8 @@ Public Class importAbgleich
                             sInfo &= "Erstellt von/am: " & firmA.ErstelltVon & " " & String.Format("{0:d}", firmA.ErstelltAm)
                             sInhalt &= "<input type='radio' name='" & sIDImport & "' "
                             sInhalt &= "value='db:" & firmA.FIID.ToString & "'>"
-                            sInhalt &= "<span title='" & HtmlText(sInfo) & "'>"
-                            sInhalt &= HtmlText(firmA.Anzeige)
+                            sInhalt &= "<span title='" & attributWert(sInfo) & "'>"
+                            sInhalt &= attributWert(firmA.Anzeige)
                             sInhalt &= "</span><br>"
                         Next
                         drHTML("Datenbank") = sInhalt
@@ -235,11 +235,6 @@ Public Class importAbgleich
         End If
 
         Return resultTable
-    End Function
-
-    Private Function HtmlText(ByVal s As String) As String
-        If s Is Nothing Then Return ""
-        Return Server.HtmlEncode(s).Replace("'", "&#39;")
     End Function
 
     Private Sub dataGridKlientenFuellen()

@@ -549,6 +549,15 @@ Public Class clsConverter
 		replaceWhiteSpace = ra
 	End Function
 
+	Public Shared Function attributWert(ByVal wert As String) As String
+		If wert Is Nothing Then
+			Return ""
+		End If
+		' The values are written inside single quotes, so the apostrophe is encoded along with
+		' the HtmlEncode output.
+		Return HttpUtility.HtmlEncode(wert).Replace("'", "&#39;")
+	End Function
+
 	Public Shared Function strToHTML(ByVal str As String) As String
 		' String, der u.a. spitze Klammern enthält so wie er für HTML passend
 		' gemacht wird. Damit ist er für HTML ausgebbar.
