@@ -192,7 +192,7 @@ Public Class clsVMerkmalJN
     Public Overrides Function manuellgeaendert() As Boolean
         Dim aChanged As Boolean = False
         If Not Me.DetailListe Is Nothing Then
-            If Me.LWert IsNot Nothing AndAlso Me.LWert.Trim.Length <> 0 Then
+            If Trim(Me.LWert).Length <> 0 Then
                 With CType(Me.Profil, clsVergleich)
                     Select Case .profilVergleichTyp
                         Case clsVergleich.pvTyp.pvtA_FFmin, clsVergleich.pvTyp.pvtAA_Fmin
