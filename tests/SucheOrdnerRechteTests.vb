@@ -1,4 +1,4 @@
-Imports System.Collections.Specialized
+﻿Imports System.Collections.Specialized
 Imports System.Reflection
 Imports System.Web
 Imports System.Web.SessionState
@@ -239,6 +239,11 @@ Public Class SucheOrdnerRechteTests
         Eingeben(S, "Kriterium:Zuname:-1", t & "Alpha")
         Eingeben(S, "Kriterium:Zuname:0", t & "Alpha", "Kriterium:Zuname:-1", t & "Beta", "Kriterium:Operator:-1", "-1:2")
         Assert.Equal({t & "Alpha", t & "Beta"}, Namen(a.DB.suchen(S)))
+        ' A search while the first row is empty keeps the "oder" of the second, which the form
+        ' shows again once empty rows are shown.
+        Eingeben(S, "Kriterium:Zuname:0", "", "Kriterium:Zuname:1", t & "Beta", "Kriterium:Operator:1", "1:2")
+        Assert.Equal({t & "Beta"}, Namen(a.DB.suchen(S)))
+        Assert.Equal(LogOperatop.loOr, S(1).Operator.Operator)
 
         S = New clsSucheKlient
         Eingeben(S, "Kriterium:Zuname:-1", t)

@@ -244,14 +244,18 @@ Public MustInherit Class clsSuche
             Dim SK As clsSuchKriterium
             Dim Result As String
             Dim TempStr As String
+            Dim AltOperator As LogOperatop
 
             For Each SK In Me.Values
                 If Not SK.leer Then
                     TempStr = SK.WhereClause(DB)
+                    ' The first group goes without a join; its own operator is kept for later builds.
+                    AltOperator = SK.Operator.Operator
                     If Result = "" Then
                         SK.Operator.Operator = LogOperatop.loNoOperator
                     End If
                     Result &= SK.Operator.ToString & "(" & TempStr & ")"
+                    SK.Operator.Operator = AltOperator
                 End If
             Next SK
             If Result = "" Then
