@@ -1,4 +1,4 @@
-﻿Imports System.Collections.Specialized
+Imports System.Collections.Specialized
 Imports System.Reflection
 Imports System.Web
 Imports System.Web.SessionState
